@@ -1,6 +1,22 @@
 # Sourced by the start and test scripts: the environment every Mono run needs, and the stand-ins.
+ROOT="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
 export MONO_IOMAP=all
+export NTLM_USER_FILE="$ROOT/stubs/SqlServer/ntlm_user"
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
   pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
 fi
+# Under Mono the native BFupPro component can't be created: its managed stand-in takes the place of 001's build.
+use_bfuppro_stub() {
+  dotnet build "$ROOT/stubs/BFupPro/BFupPro.csproj" -c "$1" -nologo -v q >/dev/null &&
+    cp "$ROOT/stubs/BFupPro/bin/$1/Interop.BFupProLib.dll" "$ROOT/bin/$1/Interop.BFupProLib.dll"
+}
+# Starts the SQL Server stand-in on a data folder; fresh=1 stops any running one and begins with empty databases.
+start_sql() {
+  local data="$1"
+  if [ "${2:-0}" = 1 ]; then
+    for d in /tmp/pap05-sql "$data"; do bash "$ROOT/stubs/SqlServer/stop.sh" "$d" >/dev/null; done
+    sleep 0.5; rm -rf "$data"
+  fi
+  bash "$ROOT/stubs/SqlServer/start.sh" "$data"
+}

@@ -161,6 +161,79 @@ namespace BFupProLib {
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
         [System.Runtime.InteropServices.DispId(61)]
         public virtual extern string BrowseFolder([System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)] string Para = "", [System.Runtime.InteropServices.In()] int pos = 0);
+
+        [System.Runtime.InteropServices.DispId(1)]
+        public virtual extern int FireEvent {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(1)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(2)]
+        public virtual extern int ShowDialog {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(2)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(3)]
+        public virtual extern int Passive {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(3)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(4)]
+        public virtual extern int Replace {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(4)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(5)]
+        public virtual extern int Refresh {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(5)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(6)]
+        public virtual extern string ProxyFtp {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(6)]
+            [param: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(7)]
+        public virtual extern string Modified {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(7)]
+            [param: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(8)]
+        public virtual extern string Header {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+            [System.Runtime.InteropServices.DispId(8)]
+            get;
+        }
+
+        public virtual extern event _IBFileUpEvents_OnCompleteEventHandler OnComplete;
+
+        public virtual extern event _IBFileUpEvents_OnLogEventHandler OnLog;
+
+        public virtual extern event _IBFileUpEvents_OnStartEventHandler OnStart;
+
+        public virtual extern event _IBFileUpEvents_OnCancelEventHandler OnCancel;
+
+        public virtual extern event _IBFileUpEvents_OnClearEventHandler OnClear;
+
+        public virtual extern event _IBFileUpEvents_OnProgressEventHandler OnProgress;
+
+        public virtual extern event _IBFileUpEvents_OnChangedEventHandler OnChanged;
     }
 
     /// <summary>
@@ -213,6 +286,65 @@ namespace BFupProLib {
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
         [System.Runtime.InteropServices.DispId(61)]
         string BrowseFolder([System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)] string Para = "", [System.Runtime.InteropServices.In()] int pos = 0);
+
+        [System.Runtime.InteropServices.DispId(1)]
+        int FireEvent {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(1)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(2)]
+        int ShowDialog {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(2)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(3)]
+        int Passive {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(3)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(4)]
+        int Replace {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(4)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(5)]
+        int Refresh {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(5)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(6)]
+        string ProxyFtp {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(6)]
+            [param: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(7)]
+        string Modified {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [System.Runtime.InteropServices.DispId(7)]
+            [param: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+            set;
+        }
+
+        [System.Runtime.InteropServices.DispId(8)]
+        string Header {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+            [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+            [System.Runtime.InteropServices.DispId(8)]
+            get;
+        }
     }
 
     /// <summary>

@@ -474,7 +474,7 @@ namespace BFupProLib {
         /// does not run a second time.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
+            this.ReleaseConnection();
             System.GC.SuppressFinalize(this);
         }
     }

@@ -55,7 +55,7 @@ Public Class Main
         If StartMode = "2" Then
             ' 新フォーム起動
             TitleName = "e-PAP環境移行ツール(マイナンバー情報対象外)"
-            Using mainForm As New frmMain
+            Using mainForm As New frmMain With {.Text = TitleName}
                 mainForm.ShowDialog()
             End Using
         Else
@@ -63,7 +63,7 @@ Public Class Main
             ' パスワードフォーム表示
             If frmPass.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' 新フォーム起動
-                Using mainForm As New frmMain
+                Using mainForm As New frmMain With {.Text = TitleName}
                     mainForm.ShowDialog()
                 End Using
             End If

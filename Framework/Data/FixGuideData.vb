@@ -1,0 +1,10 @@
+Namespace Data
+
+    ''' <summary>
+    ''' 固定ガイドのデータ
+    ''' </summary>
+    Public Class FixGuideData
+
+    End Class
+
+End Namespace

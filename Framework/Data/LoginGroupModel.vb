@@ -1,0 +1,10 @@
+Namespace Global.Jalnorex.EpapCloud.EpapWebapi.Model
+
+    ''' <summary>
+    ''' クラウドのログイングループ
+    ''' </summary>
+    Public Class LoginGroupModel
+
+    End Class
+
+End Namespace

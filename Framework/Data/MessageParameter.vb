@@ -1,0 +1,10 @@
+Namespace Data
+
+    ''' <summary>
+    ''' メッセージのパラメータ
+    ''' </summary>
+    Public Class MessageParameter
+
+    End Class
+
+End Namespace

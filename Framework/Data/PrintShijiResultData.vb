@@ -1,0 +1,10 @@
+Namespace Data
+
+    ''' <summary>
+    ''' 印刷指示
+    ''' </summary>
+    Public Class PrintShijiResultData
+
+    End Class
+
+End Namespace

@@ -57,29 +57,48 @@ static class Dbs
     }
 
     // A database that does not exist yet: master is empty, others come from Framework/Schema/<db>.sql.
+    // When that file changes later, the tables it adds (and their rows) are added to the existing database.
     public static bool Ensure(string db)
     {
         lock (Lock)
         {
-            if (Exists(db)) return true;
             var script = Find(SchemaDir, db + ".sql");
-            if (script == null && !db.Equals("master", OIC)) return false;
+            if (script == null) return Exists(db) || db.Equals("master", OIC) && Open(db) is { } m && Close(m);
+            var stamp = Path.Combine(Dir, db + ".schema"); var when = File.GetLastWriteTimeUtc(script).Ticks.ToString();
+            if (Exists(db) && File.Exists(stamp) && File.ReadAllText(stamp) == when) return true;
             using var c = Open(db);
-            if (script == null) return true;
-            Console.WriteLine($"creating {db} from {script}");
+            Console.WriteLine($"applying {script} to {db}");
             var ctx = new ScriptCtx { Db = db };
+            var have = new HashSet<string>(StringComparer.OrdinalIgnoreCase); var made = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            using (var q = c.CreateCommand()) { q.CommandText = "SELECT name FROM sqlite_master WHERE type='table'"; using var r = q.ExecuteReader(); while (r.Read()) have.Add(r.GetString(0)); }
             using (var b = c.CreateCommand()) { b.CommandText = "BEGIN"; b.ExecuteNonQuery(); }
             foreach (var st in Rewriter.Split(File.ReadAllText(script)))
             {
                 var w0 = st[0].S.ToUpperInvariant();
                 if (w0 == "USE" || w0 == "SET" || w0 == "PRINT") continue;
+                var table = TableOf(st);
+                if (w0 == "CREATE" && table != null && !have.Add(table)) continue;
+                if (w0 == "CREATE" && table != null) made.Add(table);
+                if (w0 == "INSERT" && table != null && !made.Contains(table)) continue;
                 var sql = Rewriter.Rewrite(st, ctx, null);
                 try { using var cmd = c.CreateCommand(); cmd.CommandText = sql; cmd.ExecuteNonQuery(); }
                 catch (Exception e) { Console.WriteLine($"schema {db}: {e.Message}\n  {sql}"); }
             }
             using (var e = c.CreateCommand()) { e.CommandText = "COMMIT"; e.ExecuteNonQuery(); }
+            File.WriteAllText(stamp, when);
             return true;
         }
+    }
+    static bool Close(SqliteConnection c) { c.Dispose(); return true; }
+    // The table a CREATE TABLE or INSERT INTO statement names: the last name before '(' or VALUES/SELECT.
+    static string TableOf(List<T> st)
+    {
+        int i = st.FindIndex(t => t.U == "TABLE" || t.U == "INTO");
+        if (i < 0) return null;
+        string name = null;
+        for (i++; i < st.Count && st[i].S != "(" && st[i].U != "VALUES" && st[i].U != "SELECT"; i++)
+            if (st[i].S != ".") name = st[i].S.Trim('[', ']');
+        return name;
     }
     class ScriptCtx : ICtx { public string Db { get; set; } public string Qualify(string db) => null; public string Sysfiles(string db) => "sysfiles"; }
 

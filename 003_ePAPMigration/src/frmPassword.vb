@@ -13,8 +13,6 @@ Public Class frmPassword
         Else
             ' 認証　NG
             MessageBox.Show("パスワードが間違っています。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' The button's designer DialogResult is Cancel, so resetting it to None keeps the
-            ' prompt open after a wrong password.
             Me.DialogResult = System.Windows.Forms.DialogResult.None
         End If
     End Sub

@@ -47,9 +47,8 @@ Public Class FwkMobileControlLogicGW
     ''' <returns>検索結果</returns>
     ''' <remarks>業務が一括に渡すためのフレームワークデータセットを返す所</remarks>
     Public Function GetCheckOutListAll(UserContext As UserContextData) As DataSet
-        ' Calls the same server operation as GetCheckOutList but sends no user ID. The server
-        ' receives only the context and returns the check-outs of all users.
-        Return Invoke(UserContext, "GetCheckOutList")
+        ' Sends no user ID: the server returns the check-outs of all users.
+        Return Invoke(UserContext, "GetCheckOutListAll")
     End Function
 
     ''' <summary>

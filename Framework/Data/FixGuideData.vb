@@ -4,7 +4,8 @@ Namespace Data
     ''' 固定ガイドのデータ
     ''' </summary>
     Public Class FixGuideData
-
+        ''' <summary>テーブル M_FwkFixGuide (FormID, Code, Name)</summary>
+        Public FixGuideDs As DataSet
     End Class
 
 End Namespace

@@ -4,7 +4,7 @@ Namespace Data
     ''' freee ログイン設定
     ''' </summary>
     Public Class FreeeLoginData
-
+        Public FreeeID As String
     End Class
 
 End Namespace

@@ -25,6 +25,7 @@ Namespace Data
         ''' <summary>顧問先IDの重複</summary>
         Public Enum DuplicateKomonsakiIDFlg
             None
+            Duplicate
         End Enum
 
         ''' <summary>事務所の連携区分</summary>

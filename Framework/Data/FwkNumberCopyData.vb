@@ -4,7 +4,7 @@ Namespace Data
     ''' 個人番号の複写
     ''' </summary>
     Public Class FwkNumberCopyData
-
+        Public NumberID As Integer
     End Class
 
 End Namespace

@@ -4,7 +4,7 @@ Namespace Data
     ''' 顧問先の選択
     ''' </summary>
     Public Class KomonsakiSelectCollection
-
+        Inherits List(Of Integer)
     End Class
 
 End Namespace

@@ -4,6 +4,8 @@ Namespace Global.Jalnorex.EpapCloud.EpapWebapi.Model
     ''' クラウドのログイングループ
     ''' </summary>
     Public Class LoginGroupModel
+        ''' <summary>グループのユーザー</summary>
+        Public UserIDList As New List(Of String)
 
     End Class
 

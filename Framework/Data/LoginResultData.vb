@@ -4,6 +4,9 @@ Namespace Data
     ''' ログイン結果
     ''' </summary>
     Public Class LoginResultData
+        ''' <summary>0: ログインした 1: 同じユーザーが他の端末でログイン中</summary>
+        Public Code As Integer
+        Public Message As String
 
     End Class
 

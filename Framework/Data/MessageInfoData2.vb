@@ -4,7 +4,7 @@ Namespace Data
     ''' メッセージ情報
     ''' </summary>
     Public Class MessageInfoData2
-
+        Inherits MessageInfoData
     End Class
 
 End Namespace

@@ -4,6 +4,8 @@ Namespace Data
     ''' 処理ログ
     ''' </summary>
     Public Class ProcessLoggingData
+        Public ProcessName As String
+        Public StartDateTime As DateTime
 
     End Class
 

@@ -4,7 +4,8 @@ Namespace Data
     ''' ツリーのチェック状態
     ''' </summary>
     Public Class TreeBaseData
-
+        Public NodeKey As String
+        Public Checked As Boolean
     End Class
 
 End Namespace

@@ -4,6 +4,8 @@ Namespace Data
     ''' ユーザー情報
     ''' </summary>
     Public Class UserInfoResultData
+        Public JimushoID As String
+        Public UserID As String
 
     End Class
 

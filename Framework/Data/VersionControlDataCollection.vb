@@ -4,6 +4,7 @@ Namespace Data
     ''' サブシステムのバージョン履歴
     ''' </summary>
     Public Class VersionControlDataCollection
+        Inherits List(Of VersionControlData)
         Public MaxVersionData As VersionControlData
     End Class
 

@@ -4,7 +4,8 @@ Namespace Data
     ''' ゆりかごログイン設定
     ''' </summary>
     Public Class YurikagoLoginData
-
+        Public LoginID As String
+        Public Password As String
     End Class
 
 End Namespace

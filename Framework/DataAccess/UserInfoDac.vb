@@ -5,7 +5,7 @@ Imports Jalnorex.Pap05.Framework.Library
 Namespace DataAccess
 
     ''' <summary>
-    ''' ユーザー情報 (M_FwkUserInfo) と静脈認証情報 (T_FwkJomonInfo)
+    ''' ユーザー情報 (M_FwkUserInfo, M_FwkUserSetting) と静脈認証情報 (T_FwkJomonInfo)
     ''' </summary>
     Public Class UserInfoDac
         Inherits DacBase
@@ -105,6 +105,71 @@ Namespace DataAccess
             pc.Add("@Comments10", comments10)
             ExecUpdate(con, tran, "INSERT INTO T_FwkJomonInfo (JimushoID, UserID, Informationfingerveins, Informationfingerveins2, Informationfingerveins3, Informationfingerveins4, Informationfingerveins5, Informationfingerveins6, Informationfingerveins7, Informationfingerveins8, Informationfingerveins9, Informationfingerveins10, Comments, Comments2, Comments3, Comments4, Comments5, Comments6, Comments7, Comments8, Comments9, Comments10) VALUES (@JimushoID, @UserID, @Informationfingerveins, @Informationfingerveins2, @Informationfingerveins3, @Informationfingerveins4, @Informationfingerveins5, @Informationfingerveins6, @Informationfingerveins7, @Informationfingerveins8, @Informationfingerveins9, @Informationfingerveins10, @Comments, @Comments2, @Comments3, @Comments4, @Comments5, @Comments6, @Comments7, @Comments8, @Comments9, @Comments10)", pc, timeout)
         End Sub
+
+        ''' <summary>
+        ''' ユーザー。無ければ Nothing
+        ''' </summary>
+        Public Function GetUserInfo(ByVal jimushoID As String, ByVal userID As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As UserInfoResultData
+            Dim ds As DataSet = ExecSelect(con, tran, "SELECT JimushoID, UserID FROM M_FwkUserInfo WHERE JimushoID = @JimushoID AND UserID = @UserID", KeyParameters(jimushoID, userID), Function() NewDataSet("UserInfo"), timeout)
+            Return ToUserInfoList(ds).FirstOrDefault()
+        End Function
+
+        ''' <summary>
+        ''' 事務所の全ユーザー (UserID 順)
+        ''' </summary>
+        Public Function GetUserInfoList(ByVal jimushoID As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As UserInfoResultData()
+            Dim ds As DataSet = ExecSelect(con, tran, "SELECT JimushoID, UserID FROM M_FwkUserInfo WHERE JimushoID = @JimushoID ORDER BY UserID", KeyParameters(jimushoID, Nothing), Function() NewDataSet("UserInfo"), timeout)
+            Return ToUserInfoList(ds)
+        End Function
+
+        ''' <summary>
+        ''' 顧問先のサブシステムを許可されたユーザー (M_FwkKomonsakiPermission)。komonsakiUserOnly なら顧問先ユーザーだけ
+        ''' </summary>
+        Public Function GetUserInfoListByKomonsakiPermission(ByVal jimushoID As String, ByVal komonsakiID As String, ByVal subSystemID As String, ByVal komonsakiUserOnly As Boolean, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As UserInfoResultData()
+            Dim pc As ParameterCollection = KeyParameters(jimushoID, Nothing)
+            pc.Add("@KomonsakiID", komonsakiID)
+            pc.Add("@SubSystemID", subSystemID)
+            Dim sql As String = "SELECT u.JimushoID, u.UserID FROM M_FwkUserInfo u" &
+                " INNER JOIN M_FwkKomonsakiPermission p ON p.JimushoID = u.JimushoID AND p.UserID = u.UserID" &
+                " LEFT JOIN M_FwkUserSetting s ON s.JimushoID = u.JimushoID AND s.UserID = u.UserID" &
+                " WHERE u.JimushoID = @JimushoID AND p.KomonsakiID = @KomonsakiID AND p.SubSystemID = @SubSystemID"
+            If komonsakiUserOnly Then
+                sql &= " AND ISNULL(s.IsKomonsakiUser, 0) = 1"
+            End If
+            Return ToUserInfoList(ExecSelect(con, tran, sql & " ORDER BY u.UserID", pc, Function() NewDataSet("UserInfo"), timeout))
+        End Function
+
+        Public Function InsertUserInfo(ByVal jimushoID As String, ByVal userID As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As Integer
+            Return ExecUpdate(con, tran, "INSERT INTO M_FwkUserInfo (JimushoID, UserID) VALUES (@JimushoID, @UserID)", KeyParameters(jimushoID, userID), timeout)
+        End Function
+
+        ''' <summary>
+        ''' ユーザー設定 (M_FwkUserSetting) の列 columns (カンマ区切り) の行
+        ''' </summary>
+        Public Function GetUserSetting(ByVal jimushoID As String, ByVal userID As String, ByVal columns As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As DataSet
+            Return ExecSelect(con, tran, "SELECT " & columns & " FROM M_FwkUserSetting WHERE JimushoID = @JimushoID AND UserID = @UserID", KeyParameters(jimushoID, userID), Function() NewDataSet("UserSetting"), timeout)
+        End Function
+
+        ''' <summary>
+        ''' ユーザー設定の列 (values のキー) を書く。行が無ければ作る
+        ''' </summary>
+        Public Function SetUserSetting(ByVal jimushoID As String, ByVal userID As String, ByVal values As Dictionary(Of String, Object), ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As Integer
+            Dim pc As ParameterCollection = KeyParameters(jimushoID, userID)
+            For Each item In values
+                pc.Add("@" & item.Key, item.Value)
+            Next
+            Dim sql As String = "UPDATE M_FwkUserSetting SET " & String.Join(", ", values.Keys.Select(Function(k) k & " = @" & k)) & " WHERE JimushoID = @JimushoID AND UserID = @UserID"
+            Dim count As Integer = ExecUpdate(con, tran, sql, pc, timeout)
+            If count = 0 Then
+                sql = "INSERT INTO M_FwkUserSetting (JimushoID, UserID, " & String.Join(", ", values.Keys) & ") VALUES (@JimushoID, @UserID, " & String.Join(", ", values.Keys.Select(Function(k) "@" & k)) & ")"
+                count = ExecUpdate(con, tran, sql, pc, timeout)
+            End If
+            Return count
+        End Function
+
+        Private Shared Function ToUserInfoList(ByVal ds As DataSet) As UserInfoResultData()
+            Return ds.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) New UserInfoResultData With {.JimushoID = NullReplace.NStr(r("JimushoID")), .UserID = NullReplace.NStr(r("UserID"))}).ToArray()
+        End Function
 
         Private Shared Function KeyParameters(ByVal jimushoID As String, ByVal userID As String) As ParameterCollection
             Dim pc As New ParameterCollection

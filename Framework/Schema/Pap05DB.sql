@@ -148,3 +148,469 @@ CREATE TABLE T_FwkMobileControl (
     PRIMARY KEY (JimushoID, KomonsakiID)
 )
 GO
+
+-- Guide view over the eLTax local bodies (NarrowCode/NarrowName: prefecture; Code/Name: the body)
+CREATE VIEW V_FwkGuideEltaxChihoKokyo AS
+SELECT TodofukenCode AS NarrowCode, TodofukenCode AS NarrowName, ChihoKokyoCode AS Code, ShikuchosonName AS Name
+FROM M_CmmEltaxChihoKokyoInfo
+GO
+
+-- Issue 13: system flags (ePAPSetupFlg, DwldSetupFlg, BackupExclusion)
+CREATE TABLE M_FwkSystemFlag (
+    FlagName NVARCHAR(50) NOT NULL PRIMARY KEY,
+    FlagValue BIT NOT NULL
+)
+GO
+
+CREATE TABLE M_FwkUserSetting (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    IsKomonsakiUser BIT NULL,
+    SupplyOrderFlg BIT NULL,
+    SupplyOrderID NVARCHAR(100) NULL,
+    SupplyOrderPassword NVARCHAR(100) NULL,
+    PrintItemSettingKbn NVARCHAR(10) NULL,
+    ZaiUserSetteiMenuKbn NVARCHAR(10) NULL,
+    NkyUserSetteiMenuKbn NVARCHAR(10) NULL,
+    PRIMARY KEY (JimushoID, UserID)
+)
+GO
+
+CREATE TABLE M_FwkKomonsakiPermission (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    PRIMARY KEY (JimushoID, KomonsakiID, SubSystemID, UserID)
+)
+GO
+
+CREATE TABLE M_FwkMobileUser (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    PRIMARY KEY (JimushoID, UserID)
+)
+GO
+
+CREATE TABLE M_FwkMyNumberExcludeKomonsaki (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    PRIMARY KEY (JimushoID, KomonsakiID)
+)
+GO
+
+CREATE TABLE T_FwkExclusion (
+    ExclusionGuid NVARCHAR(36) NOT NULL PRIMARY KEY,
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NULL,
+    SubSystemID NVARCHAR(10) NULL,
+    FuncID NVARCHAR(100) NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    RegistDate DATETIME NULL
+)
+GO
+
+CREATE TABLE T_FwkMessageBoard (
+    MessageBoardGUID NVARCHAR(36) NOT NULL PRIMARY KEY,
+    JimushoID NVARCHAR(10) NOT NULL,
+    Title NVARCHAR(100) NULL,
+    Contents NVARCHAR(4000) NULL,
+    JimushoNameAddKbn BIT NULL,
+    RegistUserID NVARCHAR(20) NULL,
+    RegistDate DATETIME NULL
+)
+GO
+
+CREATE TABLE T_FwkMessageBoardUser (
+    MessageBoardGUID NVARCHAR(36) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    ReadFlg BIT NULL,
+    PRIMARY KEY (MessageBoardGUID, UserID)
+)
+GO
+
+CREATE TABLE T_FwkProcessLog (
+    LogNumber INT NOT NULL,
+    JimushoID NVARCHAR(10) NULL,
+    UserID NVARCHAR(20) NULL,
+    SubSystemID NVARCHAR(10) NULL,
+    KomonsakiID NVARCHAR(10) NULL,
+    ClassName NVARCHAR(200) NULL,
+    ProcessName NVARCHAR(200) NULL,
+    StartDateTime DATETIME NULL,
+    EndDateTime DATETIME NULL
+)
+GO
+
+CREATE TABLE T_FwkSaiban (
+    JimushoID NVARCHAR(10) NOT NULL,
+    NumberKey NVARCHAR(50) NOT NULL,
+    CurrentNumber INT NOT NULL,
+    PRIMARY KEY (JimushoID, NumberKey)
+)
+GO
+
+CREATE TABLE T_FwkLogSaiban (
+    JimushoID NVARCHAR(10) NOT NULL,
+    NumberKey NVARCHAR(50) NOT NULL,
+    CurrentNumber INT NOT NULL,
+    PRIMARY KEY (JimushoID, NumberKey)
+)
+GO
+
+CREATE TABLE M_CmmBank (
+    BankKyodoCode NVARCHAR(4) NOT NULL PRIMARY KEY,
+    CategoryNumber NVARCHAR(2) NOT NULL,
+    DisplayNumber NVARCHAR(4) NOT NULL,
+    BankName NVARCHAR(50) NOT NULL
+)
+GO
+
+CREATE TABLE M_CmmZeimusho (
+    ZeimushoNumber NVARCHAR(5) NOT NULL PRIMARY KEY,
+    ZeimushoName NVARCHAR(50) NOT NULL
+)
+GO
+
+CREATE TABLE M_CmmZipCode (
+    ZipCode NVARCHAR(7) NOT NULL,
+    ShikuchosonKbn NVARCHAR(1) NOT NULL,
+    ShikuchosonCode NVARCHAR(6) NOT NULL,
+    Todofuken NVARCHAR(10) NOT NULL,
+    Shikuchoson NVARCHAR(50) NULL,
+    Choiki NVARCHAR(100) NULL,
+    PRIMARY KEY (ZipCode, ShikuchosonKbn, ShikuchosonCode)
+)
+GO
+
+CREATE TABLE M_FwkFixGuide (
+    FormID NVARCHAR(100) NOT NULL,
+    Code NVARCHAR(20) NOT NULL,
+    Name NVARCHAR(200) NULL,
+    PRIMARY KEY (FormID, Code)
+)
+GO
+
+CREATE TABLE M_FwkCoReportsKanri (
+    ClassName NVARCHAR(200) NOT NULL PRIMARY KEY,
+    FormFileName NVARCHAR(260) NOT NULL
+)
+GO
+
+CREATE TABLE M_FwkReportList (
+    ClassName NVARCHAR(200) NOT NULL PRIMARY KEY,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    GroupCode NVARCHAR(20) NOT NULL,
+    FormName NVARCHAR(100) NOT NULL,
+    DisplayOrder INT NOT NULL,
+    TrademarkUse BIT NOT NULL
+)
+GO
+
+CREATE TABLE T_FwkPrintBusu (
+    JimushoID NVARCHAR(10) NOT NULL,
+    ClassName NVARCHAR(200) NOT NULL,
+    Busu INT NOT NULL,
+    PRIMARY KEY (JimushoID, ClassName)
+)
+GO
+
+CREATE TABLE M_FwkPrintItemDefault (
+    ClassName NVARCHAR(200) NOT NULL,
+    PrintItemID NVARCHAR(50) NOT NULL,
+    PrintValue NVARCHAR(200) NULL,
+    PRIMARY KEY (ClassName, PrintItemID)
+)
+GO
+
+CREATE TABLE T_FwkPrintItemSetting (
+    JimushoID NVARCHAR(10) NOT NULL,
+    ClassName NVARCHAR(200) NOT NULL,
+    PrintItemID NVARCHAR(50) NOT NULL,
+    PrintValue NVARCHAR(200) NULL,
+    PRIMARY KEY (JimushoID, ClassName, PrintItemID)
+)
+GO
+
+CREATE TABLE T_FwkOutputInitSetting (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    OutputInitSetting INT NOT NULL,
+    PRIMARY KEY (JimushoID, UserID)
+)
+GO
+
+CREATE TABLE T_FwkJimushoShohyo (
+    JimushoID NVARCHAR(10) NOT NULL PRIMARY KEY,
+    Shohyo VARBINARY(MAX) NOT NULL
+)
+GO
+
+CREATE TABLE T_FwkKomonsakiShohyo (
+    JimushoID NVARCHAR(10) NOT NULL,
+    NaibuID INT NOT NULL,
+    Shohyo VARBINARY(MAX) NOT NULL,
+    PRIMARY KEY (JimushoID, NaibuID)
+)
+GO
+
+CREATE TABLE M_FwkMessageInfo (
+    MessageID NVARCHAR(20) NOT NULL PRIMARY KEY,
+    Title NVARCHAR(100) NULL,
+    Message NVARCHAR(1000) NOT NULL,
+    Icon INT NOT NULL,
+    Buttons INT NOT NULL
+)
+GO
+
+CREATE TABLE T_FwkTreeCheckState (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    GamenID NVARCHAR(100) NOT NULL,
+    NodeKey NVARCHAR(200) NOT NULL,
+    Checked BIT NOT NULL,
+    PRIMARY KEY (JimushoID, UserID, GamenID, NodeKey)
+)
+GO
+
+CREATE TABLE T_FwkFreeeLogin (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    FreeeID NVARCHAR(256) NULL,
+    PRIMARY KEY (JimushoID, UserID)
+)
+GO
+
+CREATE TABLE T_FwkYurikagoLogin (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    LoginID NVARCHAR(256) NULL,
+    Password NVARCHAR(256) NULL,
+    PRIMARY KEY (JimushoID, UserID)
+)
+GO
+
+CREATE TABLE T_FwkYurikagoSystemInfo (
+    JimushoID NVARCHAR(10) NOT NULL PRIMARY KEY,
+    JimushoRenkeiKbn INT NULL,
+    LoginID NVARCHAR(256) NULL,
+    Password NVARCHAR(256) NULL,
+    NumberHokankoURL NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_FwkYurikagoKomonsakiRenkei (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    RenkeiKbn INT NULL,
+    RenkeiStatus INT NULL,
+    PRIMARY KEY (JimushoID, KomonsakiID)
+)
+GO
+
+CREATE TABLE T_FwkYurikagoJournal (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    UpdateDate DATETIME NULL
+)
+GO
+
+CREATE TABLE T_FwkDwldControl (
+    JimushoID NVARCHAR(10) NOT NULL PRIMARY KEY,
+    DwldControlInfo NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_FwkDwldNoticeControl (
+    NoticeID NVARCHAR(36) NOT NULL PRIMARY KEY,
+    UseNoticeFlg NVARCHAR(1) NOT NULL,
+    DownloadType INT NOT NULL,
+    Title NVARCHAR(200) NULL,
+    Contents NVARCHAR(4000) NULL,
+    NoticeDate DATETIME NULL
+)
+GO
+
+CREATE TABLE T_FwkePAPInfo (
+    InfoID NVARCHAR(36) NOT NULL PRIMARY KEY,
+    Title NVARCHAR(200) NULL,
+    Contents NVARCHAR(4000) NULL,
+    JuyoDispFlg BIT NOT NULL,
+    InfoDate DATETIME NULL
+)
+GO
+
+CREATE TABLE T_FwkSystemInfo (
+    JimushoID NVARCHAR(10) NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    SubSystemName NVARCHAR(100) NULL,
+    Revision NVARCHAR(30) NULL,
+    UpdateNoticeKbn BIT NOT NULL,
+    PRIMARY KEY (JimushoID, SubSystemID)
+)
+GO
+
+CREATE TABLE T_FwkUpdateHistory (
+    JimushoID NVARCHAR(10) NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    Revision NVARCHAR(30) NOT NULL,
+    UpdateDate DATETIME NULL,
+    Contents NVARCHAR(4000) NULL,
+    PRIMARY KEY (JimushoID, SubSystemID, Revision)
+)
+GO
+
+CREATE TABLE T_FwkVersionHistory (
+    JimushoID NVARCHAR(10) NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    Revision NVARCHAR(30) NOT NULL,
+    DataVersion INT NOT NULL,
+    FromJigyoNendo DATETIME NULL,
+    ToJigyoNendo DATETIME NULL,
+    PRIMARY KEY (JimushoID, SubSystemID, Revision)
+)
+GO
+
+CREATE TABLE T_FwkLicense (
+    JimushoID NVARCHAR(10) NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    Version NVARCHAR(20) NOT NULL,
+    LicenseKey NVARCHAR(100) NULL,
+    FromKigen DATETIME NULL,
+    ToKigen DATETIME NULL,
+    PRIMARY KEY (JimushoID, SubSystemID, Version)
+)
+GO
+
+-- Client (komonsaki) data per NaibuID beside M_CmmKomonsakiInfo: subsystem, year, use flag, transfer links, group,
+-- the tax accountant in charge (FwkKomonsakiUtilLogic)
+CREATE TABLE T_FwkKomonsakiSubSystem (
+    JimushoID NVARCHAR(10) NOT NULL,
+    NaibuID INT NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    KomonsakiName NVARCHAR(100) NULL,
+    JigyoNendo INT NULL,
+    UseFlg INT NOT NULL DEFAULT 1,
+    ZennenNaibuID INT NULL,
+    ParentNaibuID INT NULL,
+    GroupID NVARCHAR(20) NULL,
+    KanyoZeirishiName NVARCHAR(50) NULL,
+    KanyoZeirishiKataGaki NVARCHAR(50) NULL,
+    ChokusetsuJyuninFlg INT NOT NULL DEFAULT 0,
+    PRIMARY KEY (JimushoID, NaibuID)
+)
+GO
+
+CREATE TABLE T_FwkShoriKbn (
+    JimushoID NVARCHAR(10) NOT NULL,
+    NaibuID INT NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    ShoriKbn INT NOT NULL DEFAULT 0,
+    DataVersion INT NOT NULL DEFAULT 0,
+    LastUpdateTime DATETIME NULL,
+    PRIMARY KEY (JimushoID, NaibuID, SubSystemID)
+)
+GO
+
+CREATE TABLE M_FwkSubSystemDataVersion (
+    SubSystemID NVARCHAR(10) NOT NULL PRIMARY KEY,
+    DataVersion INT NOT NULL
+)
+GO
+
+CREATE TABLE M_FwkTableVersion (
+    TableName NVARCHAR(100) NOT NULL PRIMARY KEY,
+    UpdateVersion NVARCHAR(20) NOT NULL
+)
+GO
+
+CREATE TABLE T_FwkKomonsakiShimebi (
+    JimushoID NVARCHAR(10) NOT NULL,
+    NaibuID INT NOT NULL,
+    Shimebi INT NOT NULL,
+    PRIMARY KEY (JimushoID, NaibuID, Shimebi)
+)
+GO
+
+CREATE TABLE M_CmmKomonsakiValue (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    ValueName NVARCHAR(50) NOT NULL,
+    Value NVARCHAR(400) NULL,
+    PRIMARY KEY (JimushoID, KomonsakiID, ValueName)
+)
+GO
+
+CREATE TABLE M_CmmZeirishi (
+    JimushoID NVARCHAR(10) NOT NULL,
+    ZeirishiName NVARCHAR(50) NOT NULL,
+    KataGaki NVARCHAR(50) NULL,
+    JimushoName NVARCHAR(100) NULL,
+    DaihyoFlg INT NOT NULL DEFAULT 0,
+    PRIMARY KEY (JimushoID, ZeirishiName)
+)
+GO
+
+CREATE TABLE T_DssXmlInfo (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssEtaxTenpu (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssEtaxTenpuJiyo (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssEtaxShinkokuTokureiTodokede (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssAutoDirectSetteiEtax (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssELtaxRiyoTodokedeNew (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssELtaxRiyoTodokedeNewMeisai (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_DssKomonsakiIDRireki (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    Data NVARCHAR(400) NULL
+)
+GO
+
+CREATE TABLE T_FwkSubSystemPassword (
+    JimushoID NVARCHAR(10) NOT NULL,
+    KomonsakiID NVARCHAR(10) NOT NULL,
+    SubSystemID NVARCHAR(10) NULL,
+    Password NVARCHAR(100) NULL
+)
+GO

@@ -10,7 +10,7 @@ Imports GrapeCity.Win.Input
 ''' <remarks>
 ''' </remarks>
 <ClassVersionAttribute("10.0.0")> _
-<Designer(GetType(Design))> _
+<Designer(GetType(JalnorexDateTimeEditor5.Design))> _
 Public Class JalnorexDateTimeEditor5
     Inherits System.Windows.Forms.UserControl
     Implements IJalnorexHelpControl
@@ -596,11 +596,11 @@ Public Class JalnorexDateTimeEditor5
 
         ElseIf btnClicked = (Me.ActiveControl Is btnMonth) Then
             Me.cmbMonth.Focus()
-            Me.cmbMonth.DroppedDown = Not Me.cmbYear.DroppedDown
+            Me.cmbMonth.DroppedDown = Not Me.cmbMonth.DroppedDown
 
         ElseIf btnClicked = (Me.ActiveControl Is btnDay) Then
             Me.cmbDay.Focus()
-            Me.cmbDay.DroppedDown = Not Me.cmbYear.DroppedDown
+            Me.cmbDay.DroppedDown = Not Me.cmbDay.DroppedDown
 
 
         End If
@@ -1246,14 +1246,14 @@ cmbDay.KeyExit _
 
 
     Public Sub ClearHelpCursor() Implements Framework.UI.IJalnorexHelpControl.ClearHelpCursor
-        If HelpController.Instance.IsItemHelp Then Return
-        Cursor = Cursors.Arrow
-        Cursor = Cursors.Help
+        If Not HelpController.Instance.IsItemHelp Then Return
+        ResetCursor()
     End Sub
 
     Public Sub SetHelpCursor() Implements Framework.UI.IJalnorexHelpControl.SetHelpCursor
-        If Not HelpController.Instance.IsItemHelp Then Return
-        ResetCursor()
+        If HelpController.Instance.IsItemHelp Then Return
+        Cursor = Cursors.Arrow
+        Cursor = Cursors.Help
     End Sub
 
     Protected Overrides Sub OnMouseDown(e As System.Windows.Forms.MouseEventArgs)

@@ -449,7 +449,7 @@ Public Class JalnorexFunctionControl
       System.ComponentModel.DefaultValue("")> _
     Public Property F4KeyText() As String
         Get
-            Return btnFunctionKey4.FunctionButtonText
+            Return m_F4KeyText
         End Get
         Set(ByVal Value As String)
             m_F4KeyText = Value
@@ -2413,10 +2413,10 @@ Public Property SF1KeyText() As String
             ' left Control never matches. The test runs on every key-down that reaches the form,
             ' including the press of right Control itself, and auto-repeat repeats it while the
             ' key is held.
-            If (GetKeyState(System.Windows.Forms.Keys.RControlKey) And 128) = 128 Then
+            If FwkEPapInputControlData.Instance.CanUseRightControlKeyReplace Then
                 ' When CanUseRightControlKeyReplace is False, right Control is treated as an
                 ' ordinary key: nothing is sent and the key is not marked handled.
-                If FwkEPapInputControlData.Instance.CanUseRightControlKeyReplace Then
+                If (GetKeyState(System.Windows.Forms.Keys.RControlKey) And 128) = 128 Then
                     ' e.Shift is False here, and the refresh above has already matched the bar to
                     ' it. So this always takes the non-shift path: it raises F10KeyDown when
                     ' m_F10Enabled is True and never SF10KeyDown.
@@ -3008,7 +3008,7 @@ Public Property SF1KeyText() As String
         If Form.ActiveForm Is m_MyParentForm = False Then Return
 
         ' SHIFTキーが押されているか調査する
-        Dim IsPuttingShiftKey As Boolean = CBool(GetKeyState(Keys.ShiftKey) And 128)
+        Dim IsPuttingShiftKey As Boolean = (Control.ModifierKeys And Keys.Shift) = Keys.Shift
         ' SHIFTキーが押されていれば
         If IsPuttingShiftKey <> m_IsPuttingShiftKey Then
             ' Elapsed runs on the UI thread only because the designer sets SynchronizingObject to

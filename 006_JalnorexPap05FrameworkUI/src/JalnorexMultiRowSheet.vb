@@ -847,7 +847,7 @@ Public Class JalnorexMultiRowSheet
     Public Function GetDBValue(ByVal pos As MPosition) As Object
         'V5.00 start
 
-        If Me.Item(pos).Value Is Nothing Or CStr(Me.Item(pos).Value) = "" Then
+        If Me.Item(pos).Value Is Nothing OrElse Convert.ToString(Me.Item(pos).Value) = "" Then
             Return DBNull.Value
         Else
             Return Me.Item(pos).Value

@@ -14,12 +14,23 @@ Namespace Library
             Return value.ToString()
         End Function
 
-        <Extension()>
         Public Function NInt(ByVal value As Object) As Integer
             If value Is Nothing OrElse IsDBNull(value) OrElse Not IsNumeric(value) Then
                 Return 0
             End If
             Return CInt(value)
+        End Function
+
+        ' Extension forms only for the types callers write them on (value.NStr, text.NInt): an extension on Object
+        ' would be taken for Me.NStr inside any class, and an unqualified NStr(x) there would then index its result.
+        <Extension()>
+        Public Function NStr(ByVal value As Integer) As String
+            Return value.ToString()
+        End Function
+
+        <Extension()>
+        Public Function NInt(ByVal value As String) As Integer
+            Return NInt(CObj(value))
         End Function
 
         Public Function NDec(ByVal value As Object) As Decimal

@@ -63,7 +63,7 @@ namespace GrapeCity.Win.Input
         }
     }
 
-    public class Edit : TextBox
+    public class Edit : TextBox, ISupportInitialize
     {
         const int WM_PASTE = 0x302;
         ShortcutCollection shortcuts = new ShortcutCollection();
@@ -110,6 +110,8 @@ namespace GrapeCity.Win.Input
 
         /// <summary>Shows the TipInfo in a balloon under the box.</summary>
         public void ShowTip() { tipInfo.Show(tip ?? (tip = new ToolTip()), this); }
+        public void BeginInit() { }
+        public void EndInit() { }
 
         protected virtual void OnTextChanging(TextChangingEventArgs e) { TextChanging?.Invoke(this, e); }
         protected virtual void OnKeyExit(KeyExitEventArgs e) { KeyExit?.Invoke(this, e); }
@@ -170,7 +172,7 @@ namespace GrapeCity.Win.Input
         }
     }
 
-    public class Combo : ComboBox
+    public class Combo : ComboBox, ISupportInitialize
     {
         ShortcutCollection shortcuts = new ShortcutCollection();
         DropDown dropDown = new DropDown();
@@ -233,6 +235,8 @@ namespace GrapeCity.Win.Input
         }
 
         public void ShowTip() { tipInfo.Show(tip ?? (tip = new ToolTip()), this); }
+        public void BeginInit() { }
+        public void EndInit() { }
 
         protected virtual void OnTextChanging(TextChangingEventArgs e) { TextChanging?.Invoke(this, e); }
         protected virtual void OnKeyExit(KeyExitEventArgs e) { KeyExit?.Invoke(this, e); }

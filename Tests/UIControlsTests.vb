@@ -1,0 +1,164 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports System.Windows.Forms
+Imports GrapeCity.Win.ElTabelle
+Imports GrapeCity.Win.ElTabelle.Editors
+Imports Jalnorex.Pap05.Framework.Data
+Imports Jalnorex.Pap05.Framework.UI
+
+''' <summary>006's controls on a FormBase, driven by real key strokes on the Xvfb display.</summary>
+Public Class UIControlsTests
+
+    ' Keys go in through XTest (Mono's SendKeys turns F-keys into letters).
+    <DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11")> Private Shared Function XInternAtom(ByVal d As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+    End Function
+    <DllImport("libX11")> Private Shared Function XDefaultRootWindow(ByVal d As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11")> Private Shared Function XChangeProperty(ByVal d As IntPtr, ByVal w As IntPtr, ByVal prop As IntPtr, ByVal type As IntPtr, ByVal format As Integer, ByVal mode As Integer, ByRef data As IntPtr, ByVal n As Integer) As Integer
+    End Function
+    <DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal d As IntPtr, ByVal w As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    End Function
+    <DllImport("libX11")> Private Shared Function XKeysymToKeycode(ByVal d As IntPtr, ByVal keysym As IntPtr) As Byte
+    End Function
+    <DllImport("libX11")> Private Shared Function XFlush(ByVal d As IntPtr) As Integer
+    End Function
+    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeKeyEvent(ByVal d As IntPtr, ByVal keycode As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
+    End Function
+    Private Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
+    Private Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
+
+    ''' <summary>Shows the form as the active window with the keyboard focus (Xvfb runs no window manager).</summary>
+    Private Shared Function NewForm(ParamArray controls As Control()) As FormBase
+        Dim f As New FormBase With {.Name = "frmUITest", .UserContext = New UserContextData, .Size = New Size(700, 300)}
+        f.Controls.AddRange(controls)
+        f.Show()
+        Application.DoEvents()
+        Dim w As IntPtr = f.Handle
+        XChangeProperty(X, XDefaultRootWindow(X), XInternAtom(X, "_NET_ACTIVE_WINDOW", False), New IntPtr(33), 32, 0, w, 1)
+        XSetInputFocus(X, w, 2, IntPtr.Zero)
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>Runs a real message loop for ms (Mono's DoEvents skips the key pre-processing, ProcessDialogKey too).</summary>
+    Private Shared Sub Pump(Optional ByVal ms As Integer = 100)
+        XFlush(X)
+        Dim ctx As New ApplicationContext
+        Dim t As New Timer With {.Interval = ms}
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               ctx.ExitThread()
+                           End Sub
+        t.Start()
+        Application.Run(ctx)
+        t.Dispose()
+    End Sub
+
+    Private Shared Sub Key(ByVal keysym As Integer, ByVal down As Boolean)
+        XTestFakeKeyEvent(X, XKeysymToKeycode(X, New IntPtr(keysym)), down, IntPtr.Zero)
+        Pump(50)
+    End Sub
+
+    Private Shared Sub Press(ByVal keysym As Integer)
+        Key(keysym, True)
+        Key(keysym, False)
+    End Sub
+
+    <Fact>
+    Public Sub FunctionBarRaisesF5AndShiftF5AndShowsShiftCaptionsWhileShiftIsDown()
+        Dim bar As New JalnorexFunctionControl With {.Dock = DockStyle.Bottom, .F5KeyText = "更新", .SF5KeyText = "再計算", .SF6KeyText = "シフト"}
+        Dim txt As New TextBox
+        Dim f = NewForm(txt, bar)
+        Dim key6 = bar.Controls.Find("btnFunctionKey6", True)(0)
+        Dim got As New List(Of String)
+        AddHandler bar.F5KeyDown, Sub() got.Add("F5")
+        AddHandler bar.SF5KeyDown, Sub()
+                                       key6.Refresh()
+                                       got.Add("SF5 key6 shown=" & key6.Enabled)
+                                   End Sub
+        txt.Focus()
+        Press(XK_F5)
+        Key(XK_Shift, True)
+        Press(XK_F5)
+        Key(XK_Shift, False)
+        Pump(300)
+        key6.Refresh()
+        Assert.Equal({"F5", "SF5 key6 shown=True"}, got)
+        Assert.False(key6.Enabled)   ' Shift released: F6 has no caption of its own
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EnterOnButtonMovesFocusInsteadOfClicking()
+        Dim btn As New JalnorexButton With {.Text = "実行", .TabIndex = 0}
+        Dim nextBox As New TextBox With {.Top = 40, .TabIndex = 1}
+        Dim f = NewForm(btn, nextBox)
+        Dim clicked As Boolean
+        AddHandler btn.Click, Sub() clicked = True
+        btn.Focus()
+        Press(XK_Return)
+        Assert.False(clicked)
+        Assert.Same(nextBox, f.ActiveControl)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DateEditorClampsTheDayToTheMonthAndErrorCheckMarksTheFirstMissingPart()
+        Dim d As New JalnorexDateTimeEditor5
+        Dim f = NewForm(d)
+        d.Value = New Date(2023, 1, 31)
+        d.Month = 2
+        Assert.Equal(New Date(2023, 2, 28), d.Value)
+
+        d.Value = Nothing
+        d.Year = 2024
+        d.Day = 5
+        Assert.False(d.ErrorCheck())
+        Assert.True(d.cmbMonth.IsError)
+        Assert.False(d.cmbYear.IsError Or d.cmbDay.IsError)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SheetKeypadMultiplyTimesHundredWithinMaxValue()
+        Dim ms As New MemoryStream
+        TemplateFileProcessor.Save(ms, New Template(1, 1, 1, 0))
+        ms.Position = 0
+        Dim s As New JalnorexMultiRowSheet
+        s.LoadTemplate(ms)
+        s.MaxMRows = 1
+        Dim pos As New MPosition(0, 0, 0)
+        s(pos).Editor = New NumberEditor With {.MaxValue = 99999D}
+        s(pos).Value = 12D
+        Dim f = NewForm(s)
+        s.Focus()
+        s.ActivePosition = pos
+        Press(XK_KP_Multiply)
+        Assert.Equal(1200D, CDec(s(pos).Value))
+        Press(XK_KP_Multiply)   ' 120000 > MaxValue: left as it is
+        Assert.Equal(1200D, CDec(s(pos).Value))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ItemHelpModeMakesAClickShowHelpInsteadOfActing()
+        Dim btn As New JalnorexButton With {.Name = "btnRun", .Text = "実行"}
+        Dim f = NewForm(btn)
+        Dim clicked As Boolean
+        AddHandler btn.Click, Sub() clicked = True
+        HelpController.Instance.SetItemHelpMode(f)
+        Assert.Same(Cursors.Help, btn.Cursor)
+        btn.PerformClick()
+        Application.DoEvents()
+        Assert.False(clicked)
+        Assert.False(HelpController.Instance.IsItemHelp)
+        Assert.Same(Cursors.Arrow, btn.Cursor)
+        Dim help = f.OwnedForms.Single()
+        Assert.Equal("この項目のヘルプはありません。", help.Controls("txtHelp").Text)
+        f.Close()
+    End Sub
+
+End Class

@@ -6,6 +6,7 @@ cd "$(dirname "$0")/.."
 ROOT=$PWD
 dotnet build Pap05.sln -c Release -nologo -v q || exit 1
 source scripts/env.sh
+use_bfuppro_stub Release || exit 1
 start_sql /tmp/pap05-sql-test 1 || exit 1
 OUT=$(mktemp)
 mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \

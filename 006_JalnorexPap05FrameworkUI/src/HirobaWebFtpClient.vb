@@ -385,6 +385,9 @@ Private Function BUpload(ByVal ftpFileName As String) As Long
 				nResult = m_BFup.UpLoad(strURL, ftpFileName)
 			End If
 		End If
+		If nResult = 0 Then
+			nResult = Long.Parse(m_BFup.Header)
+		End If
 	Catch ex As Exception
 		Throw
 	Finally
@@ -592,6 +595,9 @@ Private Function BDownLoad(ByVal dir As String, ByVal ftpFileName As String) As 
 				m_BFup.Modified = "#ftpnoop 3"
 				nResult = m_BFup.DownLoad(strURL, dir)
 			End If
+		End If
+		If nResult = 0 Then
+			nResult = Long.Parse(m_BFup.Header)
 		End If
 	Catch ex As Exception
 		Throw

@@ -20,10 +20,19 @@ Public Class AccessController
     End Function
 
     ''' <summary>
-    ''' オプションライセンスの利用状況。オプションライセンスを記録する所がこの構成には無いため、常に未契約 (Invalid)
+    ''' オプションライセンスの利用状況。事務所・サブシステム・バージョンの T_FwkLicense の行で今日が FromKigen～ToKigen に入るものがあれば Available、無ければ Invalid
     ''' </summary>
     Public Function HasOptionLicence(ByVal userContext As UserContextData, ByVal subSystemID As String, ByVal version As String) As OptionLicenceData
-        Return New OptionLicenceData With {.LicenceState = OptionLicenceKbn.Invalid}
+        Dim result As New OptionLicenceData With {.LicenceState = OptionLicenceKbn.Invalid}
+        Dim info As LicenseResultData = New ServiceGateway.FwkLicenseLogicGW().GetLicenseInfo(userContext)
+        For Each row As DataRow In info.LicenseInfo.Tables(0).Rows
+            If row("SubSystemID").ToString() = subSystemID AndAlso row("Version").ToString() = version AndAlso
+               CDate(row("FromKigen")) <= Date.Today AndAlso Date.Today <= CDate(row("ToKigen")) Then
+                result.LicenceState = OptionLicenceKbn.Available
+                result.ToKigen = CDate(row("ToKigen"))
+            End If
+        Next
+        Return result
     End Function
 
 End Class

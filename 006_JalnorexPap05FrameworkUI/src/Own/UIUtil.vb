@@ -11,6 +11,12 @@ Public Class UIUtil
         Return MessageBox.Show(message, "エラー", buttons, icon)
     End Function
 
+    ''' <summary>案内メッセージを表示する (writeLog なら Pap05.log にも書く)</summary>
+    Public Shared Function ShowInfomationMessage(ByVal message As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, Optional ByVal writeLog As Boolean = False) As DialogResult
+        If writeLog Then Logger.Instance.WriteLine(LogLevel.Info, message)
+        Return MessageBox.Show(message, "確認", buttons, icon)
+    End Function
+
     ''' <summary>名前でコントロールを探す (子孫も含む。無ければ Nothing)</summary>
     Public Shared Function FindControl(ByVal parent As Control, ByVal name As String) As Control
         Dim found As Control() = parent.Controls.Find(name, True)

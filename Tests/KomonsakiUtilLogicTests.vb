@@ -24,22 +24,6 @@ Public Class KomonsakiUtilLogicTests
         Next
     End Sub
 
-    ''' <summary>Runs sql on db with @p0, @p1, ... (Nothing is NULL).</summary>
-    Private Shared Function SqlOn(db As String, text As String, values() As Object) As DataTable
-        Using con = NewConnection(db), cmd As New SqlCommand(text, con)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-            Next
-            Dim dt As New DataTable
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End Using
-    End Function
-
-    Private Shared Function Sql(text As String, ParamArray values() As Object) As DataTable
-        Return SqlOn("Pap05DB", text, values)
-    End Function
-
     Private Shared Function NewConnection(Optional db As String = "Pap05DB") As SqlConnection
         Dim con As New SqlConnection("Data Source=(local)\Pap05;Integrated Security=True;Initial Catalog=" & db)
         con.Open()

@@ -9,16 +9,6 @@ Public Class LinkageLogicTests
     Private ReadOnly Key As String = Guid.NewGuid().ToString("N").Substring(0, 9)
     Private ReadOnly Ctx As New UserContextData With {.JimushoID = "L" & Key, .SubSystemID = "Fwk", .User = New UserContextUserData With {.UserID = "U" & Key}}
 
-    Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
-        Using con As New SqlConnection(Cs), cmd As New SqlCommand(sql, con)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            con.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub FreeeLoginSettingIsStoredPerUser()
         Dim gw As New FwkFreeeLogicGW
@@ -52,7 +42,7 @@ Public Class LinkageLogicTests
         Assert.Equal(KomonsakiRenkeiStatus.None, gw.GetKomonsakiRenkeiStatus(Ctx, "K1"))
         gw.SetKomonsakiRenkeiKbn(Ctx, Ctx.JimushoID, {New KomonsakiRenkeiData With {.KomonsakiID = "K1", .RenkeiKbn = 1}, New KomonsakiRenkeiData With {.KomonsakiID = "K2", .RenkeiKbn = 1}})
         gw.SetKomonsakiRenkeiKbn(Ctx, Ctx.JimushoID, {New KomonsakiRenkeiData With {.KomonsakiID = "K2", .RenkeiKbn = 3}})
-        Exec("UPDATE T_FwkYurikagoKomonsakiRenkei SET RenkeiStatus = 2 WHERE JimushoID = @p0 AND KomonsakiID = 'K1'", Ctx.JimushoID)
+        Sql("UPDATE T_FwkYurikagoKomonsakiRenkei SET RenkeiStatus = 2 WHERE JimushoID = @p0 AND KomonsakiID = 'K1'", Ctx.JimushoID)
         Assert.Equal(2, CInt(gw.GetKomonsakiRenkeiStatus(Ctx, "K1")))
         Assert.Equal(3, CInt(gw.GetKomonsakiRenkeiInfo(Ctx, "K2").Tables(0).Rows(0)("RenkeiKbn")))
         Assert.Equal({"K1", "K2"}, gw.GetKomonsakiRenkeiList(Ctx).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("KomonsakiID").ToString()))
@@ -63,7 +53,7 @@ Public Class LinkageLogicTests
     <Fact>
     Public Sub YurikagoJournalIsReadAndCleared()
         For Each k As String In {"K1", "K2", "K1"}
-            Exec("INSERT INTO T_FwkYurikagoJournal (JimushoID, KomonsakiID, UpdateDate) VALUES (@p0, @p1, @p2)", Ctx.JimushoID, k, Now)
+            Sql("INSERT INTO T_FwkYurikagoJournal (JimushoID, KomonsakiID, UpdateDate) VALUES (@p0, @p1, @p2)", Ctx.JimushoID, k, Now)
         Next
         Dim gw As New FwkYurikagoLogicGW
         Assert.Equal(3, gw.GetJournalForAutoUpdate(Ctx).Tables(0).Rows.Count)
@@ -77,13 +67,13 @@ Public Class LinkageLogicTests
     Public Sub DownloadControlAndNotices()
         Dim gw As New FwkDwldControlLogicGW
         Assert.Equal("", gw.GetDwldControlInfo(Ctx))
-        Exec("INSERT INTO T_FwkDwldControl (JimushoID, DwldControlInfo) VALUES (@p0, 'Nky=1')", Ctx.JimushoID)
+        Sql("INSERT INTO T_FwkDwldControl (JimushoID, DwldControlInfo) VALUES (@p0, 'Nky=1')", Ctx.JimushoID)
         Assert.Equal("Nky=1", gw.GetDwldControlInfo(Ctx))
 
-        Dim sql As String = "INSERT INTO T_FwkDwldNoticeControl (NoticeID, UseNoticeFlg, DownloadType, Title, NoticeDate) VALUES (@p0, @p1, @p2, 't', @p3)"
-        Exec(sql, Key & "a", "1", 2, Now) : Exec(sql, Key & "b", "1", 1, Now) : Exec(sql, Key & "c", "0", 2, Now)
-        sql = "INSERT INTO T_FwkePAPInfo (InfoID, Title, JuyoDispFlg, InfoDate) VALUES (@p0, 't', @p1, @p2)"
-        Exec(sql, Key & "j", True, Now) : Exec(sql, Key & "n", False, Now)
+        Dim insert As String = "INSERT INTO T_FwkDwldNoticeControl (NoticeID, UseNoticeFlg, DownloadType, Title, NoticeDate) VALUES (@p0, @p1, @p2, 't', @p3)"
+        Sql(insert, Key & "a", "1", 2, Now) : Sql(insert, Key & "b", "1", 1, Now) : Sql(insert, Key & "c", "0", 2, Now)
+        insert = "INSERT INTO T_FwkePAPInfo (InfoID, Title, JuyoDispFlg, InfoDate) VALUES (@p0, 't', @p1, @p2)"
+        Sql(insert, Key & "j", True, Now) : Sql(insert, Key & "n", False, Now)
         Dim ids = Function(ds As DataSet, col As String) ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(col).ToString()).Where(Function(s) s.StartsWith(Key)).ToArray()
         Dim notice As New FwkDwldNoticeControlLogicGW
         Assert.Equal({Key & "a"}, ids(notice.DwldNoticeControlInfo(Ctx, "1", True), "NoticeID"))
@@ -95,13 +85,13 @@ Public Class LinkageLogicTests
     <Fact>
     Public Sub ModuleDownloadSystemInfoAndHistory()
         Dim gw As New FwkModuleDownLoadLogicGW
-        Exec("INSERT INTO T_FwkSystemInfo (JimushoID, SubSystemID, SubSystemName, Revision, UpdateNoticeKbn) VALUES (@p0, 'Nky', 'n', '25.1', @p1)", Ctx.JimushoID, False)
+        Sql("INSERT INTO T_FwkSystemInfo (JimushoID, SubSystemID, SubSystemName, Revision, UpdateNoticeKbn) VALUES (@p0, 'Nky', 'n', '25.1', @p1)", Ctx.JimushoID, False)
         Assert.False(gw.HasUpdateNoticeKbn(Ctx))
-        Exec("INSERT INTO T_FwkSystemInfo (JimushoID, SubSystemID, SubSystemName, Revision, UpdateNoticeKbn) VALUES (@p0, 'Zai', 'z', '27.3', @p1)", Ctx.JimushoID, True)
+        Sql("INSERT INTO T_FwkSystemInfo (JimushoID, SubSystemID, SubSystemName, Revision, UpdateNoticeKbn) VALUES (@p0, 'Zai', 'z', '27.3', @p1)", Ctx.JimushoID, True)
         Assert.True(gw.HasUpdateNoticeKbn(Ctx))
         Assert.Equal({"Nky", "Zai"}, gw.GetSystemInfo(Ctx).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("SubSystemID").ToString()))
         For Each rev As String In {"27.1", "27.2"}
-            Exec("INSERT INTO T_FwkUpdateHistory (JimushoID, SubSystemID, Revision, UpdateDate) VALUES (@p0, 'Zai', @p1, @p2)", Ctx.JimushoID, rev, Date.Parse("2024-0" & rev.Last() & "-01"))
+            Sql("INSERT INTO T_FwkUpdateHistory (JimushoID, SubSystemID, Revision, UpdateDate) VALUES (@p0, 'Zai', @p1, @p2)", Ctx.JimushoID, rev, Date.Parse("2024-0" & rev.Last() & "-01"))
         Next
         Assert.Equal({"27.2", "27.1"}, gw.GetUpdateHistory(Ctx, "Zai").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Revision").ToString()))
         Assert.Empty(gw.GetUpdateHistory(Ctx, "Nky").Tables(0).Rows)
@@ -111,10 +101,10 @@ Public Class LinkageLogicTests
     Public Sub VersionHistoryAndMatchingDataVersion()
         Dim gw As New FwkVersionControlLogicGW
         Assert.Null(gw.GetSubSystemVersionHistory(Ctx, "Nky"))
-        Dim sql As String = "INSERT INTO T_FwkVersionHistory (JimushoID, SubSystemID, Revision, DataVersion, FromJigyoNendo, ToJigyoNendo) VALUES (@p0, 'Nky', @p1, @p2, @p3, @p4)"
-        Exec(sql, Ctx.JimushoID, "24.2013.1.1", 1, #1/1/2013#, #12/31/2013#)
-        Exec(sql, Ctx.JimushoID, "25.2014.1.10", 2, #1/1/2014#, #12/31/2014#)
-        Exec(sql, Ctx.JimushoID, "25.2014.1.9", 2, #1/1/2014#, #12/31/2014#)
+        Dim insert As String = "INSERT INTO T_FwkVersionHistory (JimushoID, SubSystemID, Revision, DataVersion, FromJigyoNendo, ToJigyoNendo) VALUES (@p0, 'Nky', @p1, @p2, @p3, @p4)"
+        Sql(insert, Ctx.JimushoID, "24.2013.1.1", 1, #1/1/2013#, #12/31/2013#)
+        Sql(insert, Ctx.JimushoID, "25.2014.1.10", 2, #1/1/2014#, #12/31/2014#)
+        Sql(insert, Ctx.JimushoID, "25.2014.1.9", 2, #1/1/2014#, #12/31/2014#)
         Dim history As VersionControlDataCollection = gw.GetSubSystemVersionHistory(Ctx, "Nky")
         Assert.Equal(3, history.Count)
         Assert.Equal("25.2014.1.10", history.MaxVersionData.Revision)

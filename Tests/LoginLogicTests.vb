@@ -12,17 +12,6 @@ Public Class LoginLogicTests
 
     Private ReadOnly Id As String = "L" & Guid.NewGuid().ToString("N").Substring(0, 9)
 
-    Private Shared Function Sql(ByVal text As String, ByVal ParamArray values() As Object) As DataTable
-        Using con As New SqlConnection("Server=(local)\Pap05;Database=Pap05DB;Trusted_Connection=True;"), cmd As New SqlCommand(text, con)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Dim t As New DataTable
-            con.Open() : t.Load(cmd.ExecuteReader())
-            Return t
-        End Using
-    End Function
-
     Private Function Ctx(ByVal userID As String, Optional ByVal jimushoID As String = Nothing) As UserContextData
         Dim c As New UserContextData With {.JimushoID = If(jimushoID, Id), .SubSystemID = "Fwk"}
         c.User.UserID = userID

@@ -17,17 +17,6 @@ Public Class MasterDataLogicTests
         Return ctx
     End Function
 
-    ''' <summary>Runs sql on Pap05DB with @p0, @p1, ...</summary>
-    Private Shared Sub Sql(ByVal text As String, ByVal ParamArray values() As Object)
-        Using con As New SqlConnection("Data Source=(local)\Pap05;Initial Catalog=Pap05DB;Integrated Security=True"), cmd As New SqlCommand(text, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Shared Function Col(ByVal ds As DataSet, ByVal name As String) As String()
         Return ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(name).ToString()).ToArray()
     End Function

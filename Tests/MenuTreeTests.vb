@@ -7,16 +7,6 @@ Imports Jalnorex.Pap05.Framework.UI
 ''' <summary>Issue 7: menus, tree pages, update dialog and input-control settings as a program hosts them (Xvfb).</summary>
 Public Class MenuTreeTests
 
-    Private Shared Sub Sql(text As String, ParamArray values() As Object)
-        Using con As New SqlClient.SqlConnection("Data Source=(local)\Pap05;Integrated Security=True;Initial Catalog=Pap05DB"), cmd As New SqlClient.SqlCommand(text, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub UpdateDialogEnablesUpdateButtonByLocalType()
         Using k As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Jalnorex\Pap05\SystemInfo")

@@ -25,13 +25,8 @@ Public Class MigrationTests
     End Sub
 
     Private Shared Function Sql(ByVal db As String, ByVal text As String, ByVal ParamArray values() As Object) As Object
-        Using con As New SqlConnection("Server=(local)\Pap05;Database=" & db & ";Trusted_Connection=True;"), cmd As New SqlCommand(text, con)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Dim rows As DataTable = SqlOn(db, text, values)
+        Return If(rows.Rows.Count = 0 OrElse rows.Columns.Count = 0, Nothing, rows.Rows(0)(0))
     End Function
 
     Private Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object

@@ -14,15 +14,7 @@ Public Class MyNumberLogicTests
 
     ''' <summary>Runs sql on NMDB with @p0, @p1, ... and returns its rows.</summary>
     Private Shared Function Sql(ByVal text As String, ByVal ParamArray values() As Object) As DataTable
-        Using con As New SqlConnection("Data Source=(local)\Pap05;Initial Catalog=NMDB;Integrated Security=True"), cmd As New SqlCommand(text, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Dim dt As New DataTable
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End Using
+        Return SqlOn("NMDB", text, values)
     End Function
 
     Private Shared Sub AddNumber(ByVal ctx As UserContextData, ByVal numberID As Integer, ByVal komonsakiID As String, ByVal number As String, Optional ByVal name As String = Nothing)

@@ -7,25 +7,15 @@ Public Class StandInLogicTests
     Private ReadOnly Key As String = Guid.NewGuid().ToString("N").Substring(0, 9)
     Private ReadOnly Ctx As New UserContextData With {.JimushoID = "J" & Key, .SubSystemID = "S" & Key, .User = New UserContextUserData With {.UserID = "U" & Key}}
 
-    Private Shared Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
-        Using con As New SqlConnection("Server=(local)\Pap05;Database=Pap05DB;Trusted_Connection=True;"), cmd As New SqlCommand(sql, con)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            con.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Sub AddUser()
-        Exec("INSERT INTO M_FwkUserInfo (JimushoID, UserID, Password) VALUES (@p0, @p1, 'pw')", Ctx.JimushoID, Ctx.User.UserID)
+        Sql("INSERT INTO M_FwkUserInfo (JimushoID, UserID, Password) VALUES (@p0, @p1, 'pw')", Ctx.JimushoID, Ctx.User.UserID)
     End Sub
 
     <Fact>
     Public Sub GuideDataWithAndWithoutNarrowingAndELTaxInitValue()
         Dim pref As String = Key.Substring(0, 2)
-        Exec("DELETE FROM M_CmmEltaxChihoKokyoInfo WHERE TodofukenCode = @p0", pref)
-        Exec("INSERT INTO M_CmmEltaxChihoKokyoInfo VALUES (@p0, @p1, 'A市'), (@p2, @p1, 'B町')", pref & "001", pref, pref & "002")
+        Sql("DELETE FROM M_CmmEltaxChihoKokyoInfo WHERE TodofukenCode = @p0", pref)
+        Sql("INSERT INTO M_CmmEltaxChihoKokyoInfo VALUES (@p0, @p1, 'A市'), (@p2, @p1, 'B町')", pref & "001", pref, pref & "002")
         Dim gw As New FwkGuideLogicGW
         Dim plain As GuideResultData = gw.GetGuideData(Ctx, "V_FwkGuideEltaxChihoKokyo", False)
         Assert.Null(plain.NarrowList)
@@ -33,8 +23,8 @@ Public Class StandInLogicTests
         Dim narrow As GuideResultData = gw.GetGuideData(Ctx, "V_FwkGuideEltaxChihoKokyo", True)
         Assert.Single(narrow.NarrowList.Tables("Narrow").Select("NarrowCode = '" & pref & "'"))
 
-        Exec("DELETE FROM M_CmmTeishutsuZeimokuZeijimusho WHERE ChihoKokyoCode = @p0", pref & "000")
-        Exec("INSERT INTO M_CmmTeishutsuZeimokuZeijimusho VALUES (@p0, '504', 'Z1', '県税事務所', 'ORG', '20000101', '29991231', '20000101', '29991231')", pref & "000")
+        Sql("DELETE FROM M_CmmTeishutsuZeimokuZeijimusho WHERE ChihoKokyoCode = @p0", pref & "000")
+        Sql("INSERT INTO M_CmmTeishutsuZeimokuZeijimusho VALUES (@p0, '504', 'Z1', '県税事務所', 'ORG', '20000101', '29991231', '20000101', '29991231')", pref & "000")
         Dim init As DataTable = gw.GetELTaxTeishutsusakiInitValue(Ctx, "504", pref, "").Tables(0)
         Assert.Single(init.Rows)
         Assert.Equal({"Z1", pref & "000", "県税事務所"}, {init.Rows(0)("NarrowCode"), init.Rows(0)("Code"), init.Rows(0)("Name")})
@@ -42,8 +32,8 @@ Public Class StandInLogicTests
 
     <Fact>
     Public Sub HelpTextAndVersionList()
-        Exec("INSERT INTO M_FwkHelp VALUES (@p0, 'btnOK', 'OKボタンのヘルプ'), (@p0, '', '画面のヘルプ')", "H" & Key)
-        Exec("INSERT INTO T_FwkVersionControl VALUES (@p0, 'B', '1.2.0'), (@p0, 'A', '3.0.1')", Ctx.JimushoID)
+        Sql("INSERT INTO M_FwkHelp VALUES (@p0, 'btnOK', 'OKボタンのヘルプ'), (@p0, '', '画面のヘルプ')", "H" & Key)
+        Sql("INSERT INTO T_FwkVersionControl VALUES (@p0, 'B', '1.2.0'), (@p0, 'A', '3.0.1')", Ctx.JimushoID)
         Dim gw As New FwkHelpLogicGW
         Assert.Equal("OKボタンのヘルプ", gw.GetHelpContext(Ctx, "H" & Key, "btnOK").HelpContext)
         Assert.Equal("画面のヘルプ", gw.GetHelpContext(Ctx, "H" & Key, Nothing).HelpContext)
@@ -90,7 +80,7 @@ Public Class StandInLogicTests
 
     <Fact>
     Public Sub TaxReformSplashShownUntilSetNotDisplay()
-        Exec("INSERT INTO M_FwkKaiseiSplash VALUES (@p0, 5, '改正内容'), (@p0, 6, '次の改正')", Ctx.SubSystemID)
+        Sql("INSERT INTO M_FwkKaiseiSplash VALUES (@p0, 5, '改正内容'), (@p0, 6, '次の改正')", Ctx.SubSystemID)
         Dim gw As New FwkKaiseiSplashLogicGW
         Assert.True(gw.IsDisplaySplash(Ctx, 5))
         Assert.False(gw.IsDisplaySplash(Ctx, 4))

@@ -1,14 +1,8 @@
 ''' <summary>
-''' 複数行テキスト拡張コントロール (エラー表示)
+''' 複数行テキスト拡張コントロール (エラー表示は JalnorexTextEditor のもの)
 ''' </summary>
 Public Class JalnorexMultiLineTextBox
-    Inherits GrapeCity.Win.Input.Edit
-    Implements IJalnorexErrorControl
-
-    Private Shared ReadOnly ErrorBackColor As Color = Color.FromArgb(255, 192, 192)
-
-    Private m_IsError As Boolean
-    Private m_HoldBackColor As Color
+    Inherits JalnorexTextEditor
 
     Public Sub New()
         Me.Multiline = True
@@ -16,35 +10,5 @@ Public Class JalnorexMultiLineTextBox
     End Sub
 
     Public Property IsScaleChanging As Boolean
-
-#Region "IJalnorexErrorControl"
-    Public ReadOnly Property IsError() As Boolean Implements IJalnorexErrorControl.IsError
-        Get
-            Return m_IsError
-        End Get
-    End Property
-
-    Public Sub SetError() Implements IJalnorexErrorControl.SetError
-        Me.SetError("", "")
-    End Sub
-
-    ''' <summary>エラー色にし、ShowTip で出す見出しと文を設定する</summary>
-    Public Sub SetError(ByVal ErrorCaption As String, ByVal ErrorText As String) Implements IJalnorexErrorControl.SetError
-        If Not m_IsError Then m_HoldBackColor = Me.BackColor
-        m_IsError = True
-        Me.BackColor = ErrorBackColor
-        Me.TipInfo.Title = ErrorCaption
-        Me.TipInfo.Text = ErrorText
-        Me.TipInfo.Icon = GrapeCity.Win.Input.IconType.Error
-    End Sub
-
-    Public Sub ClearError() Implements IJalnorexErrorControl.ClearError
-        If Not m_IsError Then Return
-        m_IsError = False
-        Me.BackColor = m_HoldBackColor
-        Me.TipInfo.Title = ""
-        Me.TipInfo.Text = ""
-    End Sub
-#End Region
 
 End Class

@@ -37,6 +37,15 @@ namespace Infragistics.Win
         public Appearance() { fontData.Changed += (s, e) => OnChanged(); }
 
         void OnChanged() { Changed?.Invoke(this, EventArgs.Empty); }
+
+        /// <summary>What a control keeps in place of old when value is set: never null, with changed moved from old to it.</summary>
+        internal static Appearance Replace(Appearance old, Appearance value, EventHandler changed)
+        {
+            if (old != null) old.Changed -= changed;
+            value = value ?? new Appearance();
+            value.Changed += changed;
+            return value;
+        }
         void Set<T>(ref T field, T value) { field = value; OnChanged(); }
 
         public Color ForeColor { get { return foreColor; } set { Set(ref foreColor, value); } }

@@ -21,9 +21,7 @@ namespace Infragistics.Win.UltraWinEditors
             get { return appearance; }
             set
             {
-                if (appearance != null) appearance.Changed -= AppearanceChanged;
-                appearance = value ?? new Appearance();
-                appearance.Changed += AppearanceChanged;
+                appearance = Appearance.Replace(appearance, value, AppearanceChanged);
                 AppearanceChanged(null, EventArgs.Empty);
             }
         }
@@ -62,9 +60,7 @@ namespace Infragistics.Win.UltraWinEditors
             get { return appearance; }
             set
             {
-                if (appearance != null) appearance.Changed -= AppearanceChanged;
-                appearance = value ?? new Appearance();
-                appearance.Changed += AppearanceChanged;
+                appearance = Appearance.Replace(appearance, value, AppearanceChanged);
                 AppearanceChanged(null, EventArgs.Empty);
             }
         }

@@ -13,6 +13,10 @@ Public Class FormBase
     <System.ComponentModel.Browsable(False)>
     Public Property UserContext As UserContextData
 
+    ''' <summary>開いた画面から渡された受け渡しデータ</summary>
+    <System.ComponentModel.Browsable(False)>
+    Public Property DataHolder As DataHolder
+
     ''' <summary>フォームID (未設定ならフォーム名)</summary>
     Public Property FormID As String
         Get

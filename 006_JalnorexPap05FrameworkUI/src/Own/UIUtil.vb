@@ -11,6 +11,12 @@ Public Class UIUtil
         Return MessageBox.Show(message, "エラー", buttons, icon)
     End Function
 
+    ''' <summary>例外つきのエラーメッセージを表示する (writeLog なら例外も Pap05.log に書く)</summary>
+    Public Shared Function ShowErrorMessage(ByVal message As String, ByVal ex As Exception, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, ByVal writeLog As Boolean) As DialogResult
+        If writeLog Then Logger.Instance.WriteLine(LogLevel.Warning, message & vbCrLf & ex.ToString())
+        Return MessageBox.Show(message & vbCrLf & ex.Message, "エラー", buttons, icon)
+    End Function
+
     ''' <summary>案内メッセージを表示する (writeLog なら Pap05.log にも書く)</summary>
     Public Shared Function ShowInfomationMessage(ByVal message As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, Optional ByVal writeLog As Boolean = False) As DialogResult
         If writeLog Then Logger.Instance.WriteLine(LogLevel.Info, message)

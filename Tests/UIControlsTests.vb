@@ -13,25 +13,25 @@ Public Class UIControlsTests
     ' Keys go in through XTest (Mono's SendKeys turns F-keys into letters).
     <DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
     End Function
-    <DllImport("libX11")> Private Shared Function XInternAtom(ByVal d As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+    <DllImport("libX11")> Friend Shared Function XInternAtom(ByVal d As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
     End Function
-    <DllImport("libX11")> Private Shared Function XDefaultRootWindow(ByVal d As IntPtr) As IntPtr
+    <DllImport("libX11")> Friend Shared Function XDefaultRootWindow(ByVal d As IntPtr) As IntPtr
     End Function
-    <DllImport("libX11")> Private Shared Function XChangeProperty(ByVal d As IntPtr, ByVal w As IntPtr, ByVal prop As IntPtr, ByVal type As IntPtr, ByVal format As Integer, ByVal mode As Integer, ByRef data As IntPtr, ByVal n As Integer) As Integer
+    <DllImport("libX11")> Friend Shared Function XChangeProperty(ByVal d As IntPtr, ByVal w As IntPtr, ByVal prop As IntPtr, ByVal type As IntPtr, ByVal format As Integer, ByVal mode As Integer, ByRef data As IntPtr, ByVal n As Integer) As Integer
     End Function
-    <DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal d As IntPtr, ByVal w As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    <DllImport("libX11")> Friend Shared Function XSetInputFocus(ByVal d As IntPtr, ByVal w As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
     End Function
-    <DllImport("libX11")> Private Shared Function XKeysymToKeycode(ByVal d As IntPtr, ByVal keysym As IntPtr) As Byte
+    <DllImport("libX11")> Friend Shared Function XKeysymToKeycode(ByVal d As IntPtr, ByVal keysym As IntPtr) As Byte
     End Function
-    <DllImport("libX11")> Private Shared Function XFlush(ByVal d As IntPtr) As Integer
+    <DllImport("libX11")> Friend Shared Function XFlush(ByVal d As IntPtr) As Integer
     End Function
-    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeKeyEvent(ByVal d As IntPtr, ByVal keycode As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
+    <DllImport("libXtst.so.6")> Friend Shared Function XTestFakeKeyEvent(ByVal d As IntPtr, ByVal keycode As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
     End Function
-    Private Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
+    Friend Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
     Private Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
 
     ''' <summary>Shows the form as the active window with the keyboard focus (Xvfb runs no window manager).</summary>
-    Private Shared Function NewForm(ParamArray controls As Control()) As FormBase
+    Friend Shared Function NewForm(ParamArray controls As Control()) As FormBase
         Dim f As New FormBase With {.Name = "frmUITest", .UserContext = New UserContextData, .Size = New Size(700, 300)}
         f.Controls.AddRange(controls)
         f.Show()
@@ -44,7 +44,7 @@ Public Class UIControlsTests
     End Function
 
     ''' <summary>Runs a real message loop for ms (Mono's DoEvents skips the key pre-processing, ProcessDialogKey too).</summary>
-    Private Shared Sub Pump(Optional ByVal ms As Integer = 100)
+    Friend Shared Sub Pump(Optional ByVal ms As Integer = 100)
         XFlush(X)
         Dim ctx As New ApplicationContext
         Dim t As New Timer With {.Interval = ms}
@@ -57,12 +57,12 @@ Public Class UIControlsTests
         t.Dispose()
     End Sub
 
-    Private Shared Sub Key(ByVal keysym As Integer, ByVal down As Boolean)
+    Friend Shared Sub Key(ByVal keysym As Integer, ByVal down As Boolean)
         XTestFakeKeyEvent(X, XKeysymToKeycode(X, New IntPtr(keysym)), down, IntPtr.Zero)
         Pump(50)
     End Sub
 
-    Private Shared Sub Press(ByVal keysym As Integer)
+    Friend Shared Sub Press(ByVal keysym As Integer)
         Key(keysym, True)
         Key(keysym, False)
     End Sub

@@ -20,3 +20,13 @@ start_sql() {
   fi
   bash "$ROOT/stubs/SqlServer/start.sh" "$data"
 }
+# Writes a value an installed machine has under HKLM\SOFTWARE\Jalnorex\Pap05\<subkey> (subkey with "/"): Mono's
+# registry is a file store, its machine part under MONO_REGISTRY_PATH.
+reg_value() {
+  export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-/tmp/pap05-registry}"
+  local key="$MONO_REGISTRY_PATH/LocalMachine/software/jalnorex/pap05/${1,,}" file
+  file="$key/values.xml"
+  mkdir -p "$key"
+  [ -f "$file" ] || printf '<values>\n</values>\n' >"$file"
+  sed -i "/<value name=\"$2\"/,/<\/value>/d; s#</values>#<value name=\"$2\"\ntype=\"string\">$3</value>\n</values>#" "$file"
+}

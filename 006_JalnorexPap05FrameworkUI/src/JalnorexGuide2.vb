@@ -915,6 +915,7 @@ Partial Public Class JalnorexGuide2
             ParentForm.EndInvoke(myAsyncResult)
         End If
         m_GuideForm.Dispose()
+        m_GuideForm = Nothing
         Return NarrowData
     End Function
 

@@ -103,7 +103,7 @@ Public Class TreePageBase2
     ''' <summary>
     ''' Setting this rewires which host screen's key and move events the page forwards.
     ''' </summary>
-    <ComponentModel.Browsable(False)> Public Property TreeBase() As TreeInputBase2
+    <System.ComponentModel.Browsable(False)> Public Property TreeBase() As TreeInputBase2
         Get
             Return m_TreeBase
         End Get
@@ -112,7 +112,7 @@ Public Class TreePageBase2
         End Set
     End Property
 
-    <ComponentModel.DefaultValue(False)> <System.ComponentModel.Category("Jalnorex")> <ComponentModel.Description("同じPageを持つノードに移動したときにPageBeforeSelectイベント、PageAfterSelectイベントを発生させる場合はTrue、発生させない場合はFalse。")> Public Property RaisePageSelect() As Boolean
+    <System.ComponentModel.DefaultValue(False)> <System.ComponentModel.Category("Jalnorex")> <System.ComponentModel.Description("同じPageを持つノードに移動したときにPageBeforeSelectイベント、PageAfterSelectイベントを発生させる場合はTrue、発生させない場合はFalse。")> Public Property RaisePageSelect() As Boolean
         Get
             Return m_RaisePageSelect
         End Get
@@ -121,7 +121,7 @@ Public Class TreePageBase2
         End Set
     End Property
 
-    <ComponentModel.Description("確認ボタンを使用する場合はTrue、使用しない場合はFalse。")> <System.ComponentModel.Category("Jalnorex")> Public Property UseAffirmationButton() As Boolean
+    <System.ComponentModel.Description("確認ボタンを使用する場合はTrue、使用しない場合はFalse。")> <System.ComponentModel.Category("Jalnorex")> Public Property UseAffirmationButton() As Boolean
         Get
             ' Control.Visible reads False while the page itself is not shown, even if the button
             ' was set to True.
@@ -132,7 +132,7 @@ Public Class TreePageBase2
         End Set
     End Property
 
-    <System.ComponentModel.Category("Jalnorex"), ComponentModel.Browsable(False), ComponentModel.Description("現在自分が最終ページだったらTrue、それ以外ならFalseを返します。")> Public ReadOnly Property IsLastPage() As Boolean
+    <System.ComponentModel.Category("Jalnorex"), System.ComponentModel.Browsable(False), System.ComponentModel.Description("現在自分が最終ページだったらTrue、それ以外ならFalseを返します。")> Public ReadOnly Property IsLastPage() As Boolean
         Get
             ' The lookup uses Me.Name, so the page's Name must match what the host screen searches
             ' for.
@@ -142,7 +142,7 @@ Public Class TreePageBase2
         End Get
     End Property
 
-    <System.ComponentModel.Category("Jalnorex"), ComponentModel.Browsable(False), ComponentModel.Description("現在自分が最終ページだったらTrue、それ以外ならFalseを返します。")> Public ReadOnly Property IsLastNode() As Boolean
+    <System.ComponentModel.Category("Jalnorex"), System.ComponentModel.Browsable(False), System.ComponentModel.Description("現在自分が最終ページだったらTrue、それ以外ならFalseを返します。")> Public ReadOnly Property IsLastNode() As Boolean
         Get
             Dim frm As TreeInputBase2 = Me.FindForm
             ' This needs the tree to have an active node.
@@ -150,7 +150,7 @@ Public Class TreePageBase2
         End Get
     End Property
 
-    <ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <ComponentModel.Description("ファンクションコントロールの状態を変更できます。")> Public Property FunctionControler() As JalnorexFunctionControl
+    <System.ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <System.ComponentModel.Description("ファンクションコントロールの状態を変更できます。")> Public Property FunctionControler() As JalnorexFunctionControl
         Get
             ' The getters give Nothing in the designer or before TreeBase is assigned. The setters
             ' do no such check and need TreeBase assigned.
@@ -164,7 +164,7 @@ Public Class TreePageBase2
         End Set
     End Property
 
-    <ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <ComponentModel.Description("ヘッダコントロールの状態を変更できます。")> Public Property HeaderControler() As JalnorexHeaderControl
+    <System.ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <System.ComponentModel.Description("ヘッダコントロールの状態を変更できます。")> Public Property HeaderControler() As JalnorexHeaderControl
         Get
             If Me.DesignMode OrElse Me.TreeBase Is Nothing Then
                 Return Nothing
@@ -176,7 +176,7 @@ Public Class TreePageBase2
         End Set
     End Property
 
-    <ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <ComponentModel.Description("ツリーコントロールの状態を変更できます。")> Public Property TreeControler() As JalnorexTree
+    <System.ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <System.ComponentModel.Description("ツリーコントロールの状態を変更できます。")> Public Property TreeControler() As JalnorexTree
         Get
             If Me.DesignMode OrElse Me.TreeBase Is Nothing Then
                 Return Nothing
@@ -188,7 +188,7 @@ Public Class TreePageBase2
         End Set
     End Property
 
-    <ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <ComponentModel.Description("ステータスバーコントロールの状態を変更できます。")> Public Property StatusBarControler() As JalnorexStatusBar
+    <System.ComponentModel.Browsable(False)> <System.ComponentModel.Category("Jalnorex")> <System.ComponentModel.Description("ステータスバーコントロールの状態を変更できます。")> Public Property StatusBarControler() As JalnorexStatusBar
         Get
             If Me.DesignMode OrElse Me.TreeBase Is Nothing Then
                 Return Nothing

@@ -44,6 +44,12 @@ Namespace Data
             Available
         End Enum
 
+        ''' <summary>財務サブシステムの種類 (財務か経理か)</summary>
+        Public Enum ZaiSystemKbn
+            isKeiri
+            isZaimu
+        End Enum
+
     End Class
 
 End Namespace

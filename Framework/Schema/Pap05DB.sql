@@ -614,3 +614,124 @@ CREATE TABLE T_FwkSubSystemPassword (
     Password NVARCHAR(100) NULL
 )
 GO
+
+-- Issue 7: users with management permission (MenuBase F3), functions each user may use per subsystem (menu buttons)
+CREATE TABLE M_FwkManagementPermission (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    PRIMARY KEY (JimushoID, UserID)
+)
+GO
+
+CREATE TABLE M_FwkFuncPermission (
+    JimushoID NVARCHAR(10) NOT NULL,
+    UserID NVARCHAR(20) NOT NULL,
+    SubSystemID NVARCHAR(10) NOT NULL,
+    FuncID NVARCHAR(100) NOT NULL,
+    PRIMARY KEY (JimushoID, UserID, SubSystemID, FuncID)
+)
+GO
+
+-- Issue 8: input guides (prefectures, bank categories and banks, eLTax destinations)
+CREATE TABLE M_CmmTodofukenCode (
+    TodofukenCode NVARCHAR(2) NOT NULL PRIMARY KEY,
+    TodofukenName NVARCHAR(10) NOT NULL
+)
+GO
+
+INSERT INTO M_CmmTodofukenCode (TodofukenCode, TodofukenName) VALUES
+('01', N'北海道'),
+('02', N'青森県'),
+('03', N'岩手県'),
+('04', N'宮城県'),
+('05', N'秋田県'),
+('06', N'山形県'),
+('07', N'福島県'),
+('08', N'茨城県'),
+('09', N'栃木県'),
+('10', N'群馬県'),
+('11', N'埼玉県'),
+('12', N'千葉県'),
+('13', N'東京都'),
+('14', N'神奈川県'),
+('15', N'新潟県'),
+('16', N'富山県'),
+('17', N'石川県'),
+('18', N'福井県'),
+('19', N'山梨県'),
+('20', N'長野県'),
+('21', N'岐阜県'),
+('22', N'静岡県'),
+('23', N'愛知県'),
+('24', N'三重県'),
+('25', N'滋賀県'),
+('26', N'京都府'),
+('27', N'大阪府'),
+('28', N'兵庫県'),
+('29', N'奈良県'),
+('30', N'和歌山県'),
+('31', N'鳥取県'),
+('32', N'島根県'),
+('33', N'岡山県'),
+('34', N'広島県'),
+('35', N'山口県'),
+('36', N'徳島県'),
+('37', N'香川県'),
+('38', N'愛媛県'),
+('39', N'高知県'),
+('40', N'福岡県'),
+('41', N'佐賀県'),
+('42', N'長崎県'),
+('43', N'熊本県'),
+('44', N'大分県'),
+('45', N'宮崎県'),
+('46', N'鹿児島県'),
+('47', N'沖縄県')
+GO
+
+CREATE TABLE M_CmmBankCategory (
+    CategoryNumber NVARCHAR(2) NOT NULL PRIMARY KEY,
+    BankCategory NVARCHAR(50) NOT NULL,
+    IsHidden BIT NOT NULL
+)
+GO
+
+INSERT INTO M_CmmBankCategory (CategoryNumber, BankCategory, IsHidden) VALUES
+('01', N'都市銀行', 0),
+('02', N'地方銀行', 0),
+('03', N'信用金庫', 0),
+('09', N'その他', 1)
+GO
+
+INSERT INTO M_CmmBank (BankKyodoCode, CategoryNumber, DisplayNumber, BankName) VALUES
+('0001', '01', '0001', N'みずほ銀行'),
+('0005', '01', '0005', N'三菱ＵＦＪ銀行'),
+('0009', '01', '0009', N'三井住友銀行'),
+('0116', '02', '0116', N'北海道銀行'),
+('0117', '02', '0117', N'青森銀行'),
+('1001', '03', '1001', N'北海道信用金庫'),
+('1310', '03', '1310', N'東京信用金庫')
+GO
+
+INSERT INTO M_CmmEltaxChihoKokyoInfo (ChihoKokyoCode, TodofukenCode, ShikuchosonName) VALUES
+('13000', '13', N'東京都'),
+('13104', '13', N'新宿区'),
+('13101', '13', N'千代田区'),
+('14000', '14', N'神奈川県'),
+('14100', '14', N'横浜市')
+GO
+
+INSERT INTO M_CmmTeishutsuZeimokuZeijimusho (ChihoKokyoCode, ZeimokuKbn, ZeimuJimushoCode, ToriatsukaiShichoName, ORG2Name, YukoKigenFrom, YukoKigenTo, YukoKigenFromTax, YukoKigenToTax) VALUES
+('13000', '102', '130010', N'千代田都税事務所', N'東京都主税局', '20000101', '99991231', '20000101', '99991231'),
+('13000', '102', '130020', N'新宿都税事務所', N'東京都主税局', '20000101', '99991231', '20000101', '99991231'),
+('13104', '504', '131040', N'新宿区役所', N'新宿区', '20000101', '99991231', '20000101', '99991231'),
+('13101', '504', '131010', N'千代田区役所', N'千代田区', '20000101', '99991231', '20000101', '99991231'),
+('14000', '102', '140010', N'横浜中県税事務所', N'神奈川県税務課', '20000101', '99991231', '20000101', '99991231'),
+('14100', '504', '141000', N'横浜市役所', N'横浜市', '20000101', '99991231', '20000101', '99991231')
+GO
+
+-- Guide view over the eLTax destinations (NarrowCode/NarrowName: tax type; Code: local body; Name: office)
+CREATE VIEW V_FwkGuideEltaxTeishutsusaki AS
+SELECT ZeimokuKbn AS NarrowCode, ZeimokuKbn AS NarrowName, ChihoKokyoCode AS Code, ToriatsukaiShichoName AS Name, ZeimuJimushoCode
+FROM M_CmmTeishutsuZeimokuZeijimusho
+GO

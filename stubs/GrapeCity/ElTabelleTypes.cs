@@ -34,7 +34,7 @@ namespace GrapeCity.Win.ElTabelle
     public enum MViewMode { Grid, Row, Cell, Record }
     public enum SelectableArea { Cells, CellsWithHeaders, None }
     public enum SelectionType { Single, Multiple, None }
-    public enum CellNotifyEvents { ActiveCellChanged, ValueChanged, EditStarted, EditEnded }
+    public enum CellNotifyEvents { ActiveCellChanged, ValueChanged, EditStarted, EditEnded, TextChanged }
     /// <summary>What a key does; Leave ends the edit of the active cell and keeps what was typed.</summary>
     public enum MKeyAction { None = -1, Leave = 0, Cancel, NextCell, PreviousCell, BeginEdit }
     /// <summary>How a key move left the cell: within the sheet, past the end of a row, or past the last cell.</summary>

@@ -207,7 +207,30 @@ namespace GrapeCity.Win.Input
         public object Value { get { return Text; } set { Text = Convert.ToString(value); } }
 
         /// <summary>Fills the list with a ListItem per row: Value from ValueMember, Description from DescriptionMember.</summary>
-        public new object DataSource { get { return dataSource; } set { dataSource = value; FillFromSource(); } }
+        public new object DataSource
+        {
+            get { return dataSource; }
+            set
+            {
+                if (dataSource is IBindingList old) old.ListChanged -= SourceChanged;
+                dataSource = value;
+                if (dataSource is IBindingList bl) bl.ListChanged += SourceChanged;
+                FillFromSource();
+            }
+        }
+        void SourceChanged(object sender, ListChangedEventArgs e) { FillFromSource(); }
+
+        /// <summary>The index of the first item after startIndex whose member is text (-1: none).</summary>
+        public int FindStringExact(string text, int startIndex, TargetMember member)
+        {
+            for (int i = startIndex + 1; i < Items.Count; i++)
+            {
+                var item = Items[i] as ListItemBase;
+                object v = item == null ? Items[i] : member == TargetMember.Value ? item.Value : member == TargetMember.Description ? item.Description : item.ToString();
+                if (Convert.ToString(v) == text) return i;
+            }
+            return -1;
+        }
         public new string ValueMember { get { return valueMember; } set { valueMember = value ?? ""; FillFromSource(); } }
         public string DescriptionMember { get { return descriptionMember; } set { descriptionMember = value ?? ""; FillFromSource(); } }
 

@@ -143,4 +143,14 @@ namespace GrapeCity.Win.Input
         public ListItem() { }
         public ListItem(object value, object description) { Value = value; Description = description; }
     }
+
+    /// <summary>A list item that shows Content; Value and Description are kept with it.</summary>
+    public class ComboItem : ListItemBase
+    {
+        public object Content { get; set; }
+        public override string ToString() { return Convert.ToString(Content); }
+    }
+
+    /// <summary>Which part of a list item a search compares.</summary>
+    public enum TargetMember { Content, Value, Description }
 }

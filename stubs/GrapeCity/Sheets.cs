@@ -31,6 +31,15 @@ namespace GrapeCity.Win.ElTabelle
         public bool Highlight { get; set; } = true;
         public Color BackColor { get { return grid.ColumnHeadersDefaultCellStyle.BackColor; } set { grid.ColumnHeadersDefaultCellStyle.BackColor = value; } }
         public bool Visible { get { return grid.ColumnHeadersVisible; } set { grid.ColumnHeadersVisible = value; } }
+        /// <summary>The header of one column.</summary>
+        public ColumnHeader this[int column] { get { return new ColumnHeader(grid.Columns[column]); } }
+    }
+
+    public class ColumnHeader
+    {
+        readonly DataGridViewColumn column;
+        internal ColumnHeader(DataGridViewColumn column) { this.column = column; }
+        public string Caption { get { return column.HeaderText; } set { column.HeaderText = value; } }
     }
 
     /// <summary>What Sheet and MultiRowSheet share: grid cells, editors, keys and edit handling.</summary>
@@ -94,7 +103,7 @@ namespace GrapeCity.Win.ElTabelle
         /// <summary>True while the active cell is being edited.</summary>
         public bool EditState { get { return IsCurrentCellInEditMode; } }
 
-        public void SetColumnWidth(int column, int width) { Columns[column].Width = Math.Max(width, 0); Columns[column].Visible = width > 0; }
+        public void SetColumnWidth(int column, int width) { if (width > 0) Columns[column].Width = Math.Max(width, Columns[column].MinimumWidth); Columns[column].Visible = width > 0; }
         public int GetColumnWidth(int column) { return Columns[column].Visible ? Columns[column].Width : 0; }
 
         /// <summary>Runs a key action on the active cell.</summary>
@@ -165,6 +174,17 @@ namespace GrapeCity.Win.ElTabelle
 
         protected override void OnPaint(PaintEventArgs e) { if (redraw) base.OnPaint(e); }
 
+        /// <summary>Keeps the active cell set before the sheet was first shown (the grid would move it to the first cell).</summary>
+        protected override void OnHandleCreated(EventArgs e) { KeepCurrent(() => base.OnHandleCreated(e)); }
+        protected override void OnVisibleChanged(EventArgs e) { KeepCurrent(() => base.OnVisibleChanged(e)); }
+        protected override void OnBindingContextChanged(EventArgs e) { KeepCurrent(() => base.OnBindingContextChanged(e)); }
+        void KeepCurrent(Action run)
+        {
+            int r = CurrentCell?.RowIndex ?? -1, c = CurrentCell?.ColumnIndex ?? -1;
+            run();
+            if (r >= 0 && r < RowCount && c >= 0 && c < ColumnCount && Columns[c].Visible && (CurrentCell == null || CurrentCell.RowIndex != r || CurrentCell.ColumnIndex != c)) CurrentCell = Rows[r].Cells[c];
+        }
+
         protected override void OnEnter(EventArgs e) { base.OnEnter(e); UpdateHighlight(); }
         protected override void OnLeave(EventArgs e) { base.OnLeave(e); BeginInvoke((Action)UpdateHighlight); }
 
@@ -212,7 +232,9 @@ namespace GrapeCity.Win.ElTabelle
 
         void EditingTextChanged(object sender, EventArgs e)
         {
-            if (CurrentCell != null) RaiseNotify(CurrentCell.RowIndex, CurrentCell.ColumnIndex, CellNotifyEvents.ValueChanged);
+            if (CurrentCell == null) return;
+            RaiseNotify(CurrentCell.RowIndex, CurrentCell.ColumnIndex, CellNotifyEvents.ValueChanged);
+            RaiseNotify(CurrentCell.RowIndex, CurrentCell.ColumnIndex, CellNotifyEvents.TextChanged);
         }
 
         /// <summary>Keys typed into the cell editor that the text box does not use reach the sheet's KeyDown.</summary>

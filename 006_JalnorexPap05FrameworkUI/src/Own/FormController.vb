@@ -16,6 +16,37 @@ Public Class FormController
     ''' <summary>ログイン中のユーザーコンテキスト</summary>
     Public Property UserContext As UserContextData
 
+    ''' <summary>メインメニュー (タスクバーアイコンの元になる)</summary>
+    Public Property MainMenu As Form
+
+    ''' <summary>
+    ''' フォームIDの画面を、フォームのクラス情報 (FwkClassInfoLogicGW.GetClassInfoAboutForm) が示すアセンブリから生成して開く。
+    ''' クラス情報に無ければエラーメッセージを出して False
+    ''' </summary>
+    Public Function Open(ByVal formID As String, ByVal owner As IWin32Window, ByVal holder As DataHolder) As Boolean
+        Dim ownerBase As FormBase = TryCast(owner, FormBase)
+        Dim context As UserContextData = If(ownerBase IsNot Nothing AndAlso ownerBase.UserContext IsNot Nothing, ownerBase.UserContext, Me.UserContext)
+        Dim info As ClassInfoData = Nothing
+        For Each data As ClassInfoData In If(New ServiceGateway.FwkClassInfoLogicGW().GetClassInfoAboutForm(context).ClassInfoDatas, New ClassInfoData() {})
+            If data.ClassName = formID AndAlso data.SubSystemVersion <= context.SubSystemVersion Then info = data
+        Next
+        Dim form As Form = Nothing
+        If info IsNot Nothing Then
+            form = TryCast(Library.InstanceUtil.CreateInstance2(info.AssemblyFile, info.ClassName, Library.InstanceUtil.PathType.BusinessLogic, info.IsSystem, False), Form)
+        End If
+        If form Is Nothing Then
+            UIUtil.ShowErrorMessage("画面が見つかりませんでした。フォームID : " & formID, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+            Return False
+        End If
+        Dim base As FormBase = TryCast(form, FormBase)
+        If base IsNot Nothing Then
+            base.UserContext = context
+            base.DataHolder = holder
+        End If
+        form.Show(owner)
+        Return True
+    End Function
+
     ''' <summary>フォームをモーダルで開く (ユーザーコンテキストと受け渡しデータを渡し、開いている間は owner の HasModal を立てる)</summary>
     Public Function ShowDialog(ByVal form As Form, ByVal owner As IWin32Window, ByVal holder As DataHolder) As DialogResult
         Dim base As FormBase = TryCast(form, FormBase)

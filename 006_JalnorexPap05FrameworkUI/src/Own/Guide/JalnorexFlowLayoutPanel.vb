@@ -1,0 +1,6 @@
+''' <summary>
+''' フローレイアウトパネル
+''' </summary>
+Public Class JalnorexFlowLayoutPanel
+    Inherits System.Windows.Forms.FlowLayoutPanel
+End Class

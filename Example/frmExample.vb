@@ -9,17 +9,31 @@ Public Class frmExample
     Inherits FormBase
 
     Private WithEvents uclFunction As New JalnorexFunctionControl With {.Dock = DockStyle.Bottom}
-    Private ReadOnly lblResult As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}
+    Private ReadOnly lblResult As New Label With {.Location = New Point(20, 120), .Size = New Size(840, 160)}
+    Private ReadOnly txtBank As New TextBox With {.Name = "txtBank", .Location = New Point(140, 20)}
+    Private ReadOnly txtZeimoku As New TextBox With {.Name = "txtZeimoku", .Location = New Point(140, 55), .Width = 40, .Text = "504"}
+    Private ReadOnly txtTeishutsusaki As New TextBox With {.Name = "txtTeishutsusaki", .Location = New Point(190, 55), .Text = "13101"}
+    Private WithEvents bankSearch As JalnorexBankSearch
+    Private WithEvents eltaxGuide As New JalnorexGuideELtax With {.ParentForm = Me, .TargetControl = txtTeishutsusaki, .NarrowControl = txtZeimoku, .IsNarrow = True,
+        .GuideViewName = "V_FwkGuideEltaxTeishutsusaki", .GuideSize = New Size(300, 330), .GridCodeWidth = 50, .GridNameWidth = 135}
 
     Public Sub New()
         Me.Name = "frmExample"
+        Me.UserContext = FormController.Instance.UserContext
+        bankSearch = New JalnorexBankSearch(Me) With {.TargetControl = txtBank}
         Me.Text = "Pap05 Example"
         Me.Size = New Size(900, 400)
+        uclFunction.F1KeyText = "メニュー"
+        uclFunction.F2KeyText = "ツリー入力"
+        uclFunction.F3KeyText = "銀行検索"
+        uclFunction.F4KeyText = "提出先"
+        uclFunction.F8KeyText = "提出先追加"
         uclFunction.F5KeyText = "更新確認"
         uclFunction.F6KeyText = "Qシート"
         uclFunction.F7KeyText = "CSV"
         uclFunction.F12KeyText = "終了"
-        Me.Controls.AddRange(New Control() {lblResult, uclFunction})
+        Me.Controls.AddRange(New Control() {New Label With {.Text = "銀行 (F3)", .Location = New Point(20, 23)}, txtBank,
+            New Label With {.Text = "税目・提出先 (F4)", .Location = New Point(20, 58)}, txtZeimoku, txtTeishutsusaki, lblResult, uclFunction})
     End Sub
 
     ''' <summary>The screen the command line names, opened once the window shows.</summary>
@@ -33,6 +47,20 @@ Public Class frmExample
     ''' <summary>Opens the screen named (as on the command line).</summary>
     Public Sub OpenScreen(ByVal name As String)
         Select Case name
+            Case "menu"
+                FormController.Instance.ShowDialog(New ExampleMenu, Me, Nothing)
+            Case "tree"
+                FormController.Instance.ShowDialog(New ExampleTreeInput, Me, Nothing)
+            Case "bank"
+                bankSearch.ShowGuide()
+            Case "guide"
+                eltaxGuide.DisplayGuide()
+            Case "teishutsusaki"
+                Using dialog As New frmFwkDssELtaxTeishutsusakiSelect With {.ZeimokuKbn = txtZeimoku.Text, .ChihoKokyoCode = txtTeishutsusaki.Text}
+                    If FormController.Instance.ShowDialog(dialog, Me, Nothing) = DialogResult.OK Then
+                        lblResult.Text = String.Join(" ", dialog.ChihoKokyoCode, dialog.ZeimuJimushoCode, dialog.TeishutsusakiName)
+                    End If
+                End Using
             Case "update"
                 FormController.Instance.ShowDialog(New frmUpdateInfo, Me, Nothing)
             Case "qsheet"
@@ -42,7 +70,7 @@ Public Class frmExample
             Case "csv"
                 SaveAndLoadCsv()
             Case Else
-                MessageBox.Show("menu, tree, guide, teishutsusaki, update, qsheet, csv", Me.Text)
+                MessageBox.Show("menu, tree, bank, guide, teishutsusaki, update, qsheet, csv", Me.Text)
         End Select
     End Sub
 
@@ -58,6 +86,34 @@ Public Class frmExample
         util.SaveCsv(file, New CsvFormat, table)
         Dim loaded As CsvLoadResultData = util.LoadCsv(file, False, New CsvFormat)
         lblResult.Text = file & vbCrLf & String.Join(vbCrLf, loaded.CsvData.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" | ", r.ItemArray)))
+    End Sub
+
+    Private Sub bankSearch_GuideClose(ByVal data As DataSet, ByVal ok As Boolean) Handles bankSearch.GuideClose
+        If ok Then txtBank.Text = CStr(data.Tables(0).Rows(0)("BankCode"))
+    End Sub
+
+    Private Sub eltaxGuide_GuideClose(ByVal row As JalnorexGuideELtax.GuideRowData, ByVal ok As Boolean) Handles eltaxGuide.GuideClose
+        If ok Then lblResult.Text = String.Join(" ", row.Code, row.NarrowCode, row.Name)
+    End Sub
+
+    Private Sub uclFunction_F1KeyDown() Handles uclFunction.F1KeyDown
+        OpenScreen("menu")
+    End Sub
+
+    Private Sub uclFunction_F2KeyDown() Handles uclFunction.F2KeyDown
+        OpenScreen("tree")
+    End Sub
+
+    Private Sub uclFunction_F3KeyDown() Handles uclFunction.F3KeyDown
+        OpenScreen("bank")
+    End Sub
+
+    Private Sub uclFunction_F4KeyDown() Handles uclFunction.F4KeyDown
+        OpenScreen("guide")
+    End Sub
+
+    Private Sub uclFunction_F8KeyDown() Handles uclFunction.F8KeyDown
+        OpenScreen("teishutsusaki")
     End Sub
 
     Private Sub uclFunction_F5KeyDown() Handles uclFunction.F5KeyDown

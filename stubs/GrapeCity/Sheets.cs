@@ -91,7 +91,7 @@ namespace GrapeCity.Win.ElTabelle
         {
             bool on = keepHighlighted || ContainsFocus;
             DefaultCellStyle.SelectionBackColor = on ? highlightColor : DefaultCellStyle.BackColor.IsEmpty ? SystemColors.Window : DefaultCellStyle.BackColor;
-            DefaultCellStyle.SelectionForeColor = on ? SystemColors.HighlightText : SystemColors.WindowText;
+            DefaultCellStyle.SelectionForeColor = on && highlightColor == SystemColors.Highlight ? SystemColors.HighlightText : SystemColors.WindowText;
         }
 
         /// <summary>The cursor over the cells; Nothing is the default cursor.</summary>

@@ -113,6 +113,7 @@ Public Class GuideTests
                                                   .GuideViewName = "V_FwkGuideEltaxTeishutsusaki", .GuideSize = New Drawing.Size(300, 330), .GridCodeWidth = 50, .GridNameWidth = 135}
         Dim got As New List(Of String)
         AddHandler guide.GuideClose, Sub(row, ok) got.Add(row.Code & " " & row.Name & " " & ok)
+        Assert.Equal("那覇市役所", guide.GetNarrowCondition("47201")(0).Name)
         guide.DisplayGuide()
         Dim g = Open(Of JalnorexGuideFormELtax)()
         Dim sheet = CType(Find(g, "dgdGuide"), GrapeCity.Win.ElTabelle.MultiRowSheet)
@@ -121,9 +122,10 @@ Public Class GuideTests
         Assert.Contains("50447205", rows)
         Click(g, "btnOK")
 
-        Dim guide2 As New JalnorexGuide2ELtax With {.ParentForm = f, .TargetControl = target, .DataIndexTargetCode = 2, .DataIndexTargetName = 3}
+        Dim guide2 As New JalnorexGuide2ELtax With {.ParentForm = f, .TargetControl = target, .GuideViewName = "V_FwkGuideEltaxTeishutsusaki", .DataIndexTargetCode = 2, .DataIndexTargetName = 3}
         Dim got2 As DataRow = Nothing
         AddHandler guide2.GuideClose, Sub(data, ok) got2 = data.Tables(0).Rows(0)
+        Assert.Equal(1, guide2.GetNarrowCondition("47201").Tables(0).Rows.Count)
         guide2.DisplayGuide(New FwkGuideLogicGW().GetELTaxTeishutsusakiInitValue(ctx, "504", "47201", ""))
         Click(Open(Of JalnorexGuideForm2ELtax)(), "btnOK")
         Assert.Equal({"47201 那覇市役所 True"}, got)

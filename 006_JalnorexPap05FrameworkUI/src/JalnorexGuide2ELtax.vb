@@ -1419,6 +1419,7 @@ Partial Public Class JalnorexGuide2ELtax
         End If
 
         Me.m_GuideForm.Dispose()
+        Me.m_GuideForm = Nothing
 
         Return rtnSet
     End Function

@@ -1207,6 +1207,7 @@ Public Class JalnorexGuideELtax
         m_GuideForm = New JalnorexGuideFormELtax(Me, "", "", False)
         Dim tmprtn As JalnorexGuideELtax.GuideRowData() = m_GuideForm.GetNarrowCondition(TargetText)
         m_GuideForm.Dispose()
+        m_GuideForm = Nothing
 
         Return tmprtn
 

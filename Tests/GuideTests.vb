@@ -66,6 +66,26 @@ Public Class GuideTests
     End Sub
 
     <Fact>
+    Public Sub Guide2OnASheetOpensOnItsTargetCellAndClosesWhenTheCellIsLeft()
+        AddLocalBodies()
+        Dim sheet As New GrapeCity.Win.ElTabelle.Sheet With {.MaxColumns = 2, .MaxRows = 2, .Size = New Drawing.Size(300, 100)}
+        Dim f = UIControlsTests.NewForm(sheet)
+        Dim guide As New JalnorexGuide2 With {.ParentForm = f, .TargetWorkSheet = sheet, .TargetWorkSheetPosition = New GrapeCity.Win.ElTabelle.Position(1, 0),
+                                              .GuideViewName = "V_FwkGuideEltaxChihoKokyo", .IsViewConnect = True, .DataIndexTargetCode = 2, .DataIndexTargetName = 3}
+        Dim closes As Integer
+        AddHandler guide.GuideClose, Sub(data, ok) closes += 1
+        sheet.Focus()
+        sheet.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, 1)
+        Assert.Null(Open(Of JalnorexGuideForm2)())
+        sheet.ActivePosition = New GrapeCity.Win.ElTabelle.Position(1, 0)
+        Assert.NotNull(Open(Of JalnorexGuideForm2)())
+        sheet.ActivePosition = New GrapeCity.Win.ElTabelle.Position(0, 1)
+        Assert.Null(Open(Of JalnorexGuideForm2)())
+        Assert.Equal(1, closes)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub BankSearchListsBanksByCategoryAndReturnsBankCode()
         Sql("DELETE FROM M_CmmBankCategory WHERE CategoryNumber = '98'")
         Sql("DELETE FROM M_CmmBank WHERE CategoryNumber = '98'")

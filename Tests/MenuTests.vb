@@ -45,15 +45,6 @@ Public Class MenuTests
         Return ctx
     End Function
 
-    ''' <summary>Shows the form as the active window with the keyboard focus (Xvfb runs no window manager).</summary>
-    Private Shared Sub ShowActive(ByVal f As Form)
-        f.Show()
-        Application.DoEvents()
-        U.XChangeProperty(U.X, U.XDefaultRootWindow(U.X), U.XInternAtom(U.X, "_NET_ACTIVE_WINDOW", False), New IntPtr(33), 32, 0, f.Handle, 1)
-        U.XSetInputFocus(U.X, f.Handle, 2, IntPtr.Zero)
-        U.Pump()
-    End Sub
-
     ''' <summary>Presses keys through XTest, letting events run with DoEvents (U.Pump would lose its exit in a modal dialog the key opens).</summary>
     Private Shared Sub Press(ParamArray keysyms As Integer())
         For Each k In keysyms
@@ -108,7 +99,7 @@ Public Class MenuTests
     Public Sub SubsystemMenuOpensTypedNumberByPermissionForwardsFKeysAndAsksPassword()
         Dim ctx = NewContext("Nky")
         Using m As New TestMenu("frmTstMenu", ctx)
-            ShowActive(m)
+            U.ShowActive(m)
             Assert.True(m.btn01.Enabled)
             Assert.False(m.btn02.Enabled)   ' no permission row for F02
             TypeNumber("2")
@@ -156,7 +147,7 @@ Public Class MenuTests
                 Using m As New TestMenu("frmTstMenu", ctx)
                     m.Dss.EnabledELtax = False
                     Dim shown = WithDialogs(Sub()
-                                                ShowActive(m)
+                                                U.ShowActive(m)
                                                 TypeNumber("98")
                                             End Sub, Sub(f)
                                                      End Sub)

@@ -23,6 +23,9 @@ Public Class TreeInputTests
         Private Sub OnPrevious() Handles Me.Click_btnBaseMovePrevious
             If Visible Then Log.Add(Name & " previous")
         End Sub
+        Private Sub OnF5() Handles Me.F5KeyDown
+            If Visible Then Log.Add(Name & " F5")
+        End Sub
     End Class
 
     Private Class Host
@@ -38,11 +41,10 @@ Public Class TreeInputTests
     End Class
 
     <Fact>
-    Public Sub NextAndPreviousButtonsSwitchThePageAndRaiseThePageEvents()
+    Public Sub NextAndPreviousButtonsSwitchThePageAndRaiseThePageEventsAndFunctionKeysReachThePage()
         Dim p1 As New Page With {.Name = "pgeKihon"}, p2 As New Page With {.Name = "pgeMeisai"}
         Dim host As New Host(p1, p2)
-        host.Show()
-        Application.DoEvents()
+        UIControlsTests.ShowActive(host)
         Assert.True(p1.Visible)
         host.Click(True)
         Assert.True(p2.Visible And Not p1.Visible)
@@ -50,6 +52,8 @@ Public Class TreeInputTests
         Assert.True(p1.Visible And Not p2.Visible)
         Assert.Equal({"pgeKihon before", "pgeKihon after last=False", "pgeKihon next", "pgeMeisai before", "pgeMeisai after last=True",
                       "pgeMeisai previous", "pgeKihon before", "pgeKihon after last=False"}, Log)
+        UIControlsTests.Press(&HFFC2)
+        Assert.Equal("pgeKihon F5", Log.Last())
         host.Close()
     End Sub
 

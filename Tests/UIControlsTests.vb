@@ -30,18 +30,22 @@ Public Class UIControlsTests
     Friend Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
     Private Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
 
-    ''' <summary>Shows the form as the active window with the keyboard focus (Xvfb runs no window manager).</summary>
+    ''' <summary>A FormBase holding the controls, shown active (ShowActive).</summary>
     Friend Shared Function NewForm(ParamArray controls As Control()) As FormBase
         Dim f As New FormBase With {.Name = "frmUITest", .UserContext = New UserContextData, .Size = New Size(700, 300)}
         f.Controls.AddRange(controls)
-        f.Show()
-        Application.DoEvents()
-        Dim w As IntPtr = f.Handle
-        XChangeProperty(X, XDefaultRootWindow(X), XInternAtom(X, "_NET_ACTIVE_WINDOW", False), New IntPtr(33), 32, 0, w, 1)
-        XSetInputFocus(X, w, 2, IntPtr.Zero)
-        Pump()
+        ShowActive(f)
         Return f
     End Function
+
+    ''' <summary>Shows the form as the active window with the keyboard focus (Xvfb runs no window manager).</summary>
+    Friend Shared Sub ShowActive(ByVal f As Form)
+        f.Show()
+        Application.DoEvents()
+        XChangeProperty(X, XDefaultRootWindow(X), XInternAtom(X, "_NET_ACTIVE_WINDOW", False), New IntPtr(33), 32, 0, f.Handle, 1)
+        XSetInputFocus(X, f.Handle, 2, IntPtr.Zero)
+        Pump()
+    End Sub
 
     ''' <summary>Runs a real message loop for ms (Mono's DoEvents skips the key pre-processing, ProcessDialogKey too).</summary>
     Friend Shared Sub Pump(Optional ByVal ms As Integer = 100)

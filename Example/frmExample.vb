@@ -24,13 +24,21 @@ Public Class frmExample
         Me.Text = "Pap05 Example"
         Me.Size = New Size(900, 400)
         uclFunction.F1KeyText = "メニュー"
+        AddHandler uclFunction.F1KeyDown, Sub() OpenScreen("menu")
         uclFunction.F2KeyText = "ツリー入力"
+        AddHandler uclFunction.F2KeyDown, Sub() OpenScreen("tree")
         uclFunction.F3KeyText = "銀行検索"
+        AddHandler uclFunction.F3KeyDown, Sub() OpenScreen("bank")
         uclFunction.F4KeyText = "提出先"
-        uclFunction.F8KeyText = "提出先追加"
+        AddHandler uclFunction.F4KeyDown, Sub() OpenScreen("guide")
         uclFunction.F5KeyText = "更新確認"
+        AddHandler uclFunction.F5KeyDown, Sub() OpenScreen("update")
         uclFunction.F6KeyText = "Qシート"
+        AddHandler uclFunction.F6KeyDown, Sub() OpenScreen("qsheet")
         uclFunction.F7KeyText = "CSV"
+        AddHandler uclFunction.F7KeyDown, Sub() OpenScreen("csv")
+        uclFunction.F8KeyText = "提出先追加"
+        AddHandler uclFunction.F8KeyDown, Sub() OpenScreen("teishutsusaki")
         uclFunction.F12KeyText = "終了"
         Me.Controls.AddRange(New Control() {New Label With {.Text = "銀行 (F3)", .Location = New Point(20, 23)}, txtBank,
             New Label With {.Text = "税目・提出先 (F4)", .Location = New Point(20, 58)}, txtZeimoku, txtTeishutsusaki, lblResult, uclFunction})
@@ -94,38 +102,6 @@ Public Class frmExample
 
     Private Sub eltaxGuide_GuideClose(ByVal row As JalnorexGuideELtax.GuideRowData, ByVal ok As Boolean) Handles eltaxGuide.GuideClose
         If ok Then lblResult.Text = String.Join(" ", row.Code, row.NarrowCode, row.Name)
-    End Sub
-
-    Private Sub uclFunction_F1KeyDown() Handles uclFunction.F1KeyDown
-        OpenScreen("menu")
-    End Sub
-
-    Private Sub uclFunction_F2KeyDown() Handles uclFunction.F2KeyDown
-        OpenScreen("tree")
-    End Sub
-
-    Private Sub uclFunction_F3KeyDown() Handles uclFunction.F3KeyDown
-        OpenScreen("bank")
-    End Sub
-
-    Private Sub uclFunction_F4KeyDown() Handles uclFunction.F4KeyDown
-        OpenScreen("guide")
-    End Sub
-
-    Private Sub uclFunction_F8KeyDown() Handles uclFunction.F8KeyDown
-        OpenScreen("teishutsusaki")
-    End Sub
-
-    Private Sub uclFunction_F5KeyDown() Handles uclFunction.F5KeyDown
-        OpenScreen("update")
-    End Sub
-
-    Private Sub uclFunction_F6KeyDown() Handles uclFunction.F6KeyDown
-        OpenScreen("qsheet")
-    End Sub
-
-    Private Sub uclFunction_F7KeyDown() Handles uclFunction.F7KeyDown
-        OpenScreen("csv")
     End Sub
 
     Private Sub uclFunction_F12KeyDown() Handles uclFunction.F12KeyDown

@@ -56,18 +56,18 @@ Partial Public Class JalnorexGuide2
         Return m_GuideForm IsNot Nothing AndAlso IsExcuteTargetEvent(m_TargetMRowSheet) AndAlso m_TargetMRowSheet.ActivePosition.Equals(m_TargetMRowSheetPosition)
     End Function
 
-    ''' <summary>ターゲットのセルを離れたらガイドを閉じる (行末・シート末への移動はセルに留める)</summary>
+    ''' <summary>ターゲットのセルを離れたら TargetControl の Leave と同じくガイドを閉じる (行末・シート末への移動はセルに留める)</summary>
     Private Sub m_TargetWorkSheet_LeaveCell(ByVal sender As Object, ByVal e As LeaveCellEventArgs) Handles m_TargetWorkSheet.LeaveCell
         If e.Cancel OrElse Not IsWorkSheetGuideOpen() Then Exit Sub
         If e.MoveStatus <> MoveStatus.Normal Then
             e.NewPosition = m_TargetWorkSheet.ActivePosition
             Exit Sub
         End If
-        CloseGuideOnLeave()
+        m_TargetControl_Leave(sender, e)
     End Sub
 
     Private Sub m_TargetWorkSheet_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles m_TargetWorkSheet.Leave
-        If IsWorkSheetGuideOpen() Then CloseGuideOnLeave()
+        If IsWorkSheetGuideOpen() Then m_TargetControl_Leave(sender, e)
     End Sub
 
     Private Sub m_TargetMRowSheet_LeaveCell(ByVal sender As Object, ByVal e As MLeaveCellEventArgs) Handles m_TargetMRowSheet.LeaveCell
@@ -76,20 +76,11 @@ Partial Public Class JalnorexGuide2
             e.NewPosition = m_TargetMRowSheet.ActivePosition
             Exit Sub
         End If
-        CloseGuideOnLeave()
+        m_TargetControl_Leave(sender, e)
     End Sub
 
     Private Sub m_TargetMRowSheet_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles m_TargetMRowSheet.Leave
-        If IsMRowSheetGuideOpen() Then CloseGuideOnLeave()
-    End Sub
-
-    ''' <summary>TargetControl の Leave と同じく、選択行と選択中かを読んでから閉じて GuideClose</summary>
-    Private Sub CloseGuideOnLeave()
-        m_CloseRaised = True
-        Dim SelectData As System.Data.DataSet = m_GuideForm.GetActiveGuideData
-        Dim KeepHighlighted As Boolean = m_GuideForm.dgdBook.KeepHighlighted
-        DeleteGuide()
-        RaiseEvent GuideClose(SelectData, KeepHighlighted)
+        If IsMRowSheetGuideOpen() Then m_TargetControl_Leave(sender, e)
     End Sub
 
 End Class

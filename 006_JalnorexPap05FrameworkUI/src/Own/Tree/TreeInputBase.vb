@@ -82,10 +82,15 @@ Public Class TreeInputBase
         Next
     End Sub
 
+    ''' <summary>表示順で最後のノード (無ければ Nothing)</summary>
+    Friend Function LastNode() As TreeNode
+        Return AllNodes().LastOrDefault()
+    End Function
+
     ''' <summary>最後のノードのページがこの名前ならTrue</summary>
     Public Function LastPageSerch(ByVal pageName As String) As Boolean
-        Dim nodes As List(Of TreeNode) = AllNodes()
-        Dim page As Control = If(nodes.Count = 0, Nothing, TryCast(nodes(nodes.Count - 1).Tag, Control))
+        Dim last As TreeNode = LastNode()
+        Dim page As Control = If(last Is Nothing, Nothing, TryCast(last.Tag, Control))
         Return page IsNot Nothing AndAlso page.Name = pageName
     End Function
 

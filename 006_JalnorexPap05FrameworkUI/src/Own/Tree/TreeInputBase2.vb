@@ -9,8 +9,8 @@ Public Class TreeInputBase2
 
     ''' <summary>このキーが最後のノードならTrue</summary>
     Public Function LastNodeSerch(ByVal nodeKey As String) As Boolean
-        Dim nodes As List(Of TreeNode) = AllNodes()
-        Return nodes.Count > 0 AndAlso nodes(nodes.Count - 1).Name = nodeKey
+        Dim last As TreeNode = LastNode()
+        Return last IsNot Nothing AndAlso last.Name = nodeKey
     End Function
 
     Friend Overrides Sub AttachPage(ByVal page As Control)

@@ -59,7 +59,7 @@ Public Class Main
                 mainForm.ShowDialog()
             End Using
         Else
-            Dim frmPass As New frmPassword
+            Using frmPass As New frmPassword
             ' パスワードフォーム表示
             If frmPass.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' 新フォーム起動
@@ -67,6 +67,7 @@ Public Class Main
                     mainForm.ShowDialog()
                 End Using
             End If
+            End Using
         End If
 
         ' The mutex is released only after the dialog closes, so it stays held for the whole

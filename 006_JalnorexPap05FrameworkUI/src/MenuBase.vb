@@ -207,6 +207,7 @@ Partial Public Class MenuBase
                 Logger.Instance.WriteLine(LogLevel.Fatal, ex.ToString)
             Finally
                 mFwkAccessControllerLogicGW = Nothing
+                Pwd.Dispose()
                 Pwd = Nothing
             End Try
         End If

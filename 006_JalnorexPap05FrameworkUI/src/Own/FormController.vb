@@ -56,14 +56,10 @@ Public Class FormController
         End If
         Dim ownerBase As FormBase = TryCast(owner, FormBase)
         If ownerBase IsNot Nothing Then ownerBase.HasModal = True
-        Dim hadOwner As Boolean = form.Owner IsNot Nothing
         Try
             Return form.ShowDialog(owner)
         Finally
             If ownerBase IsNot Nothing Then ownerBase.HasModal = False
-            ' Mono's ShowDialog leaves the owner set (.NET keeps it only while the dialog shows); a dialog its
-            ' caller never disposes would otherwise reach back into a closed owner when it is finalized.
-            If Not hadOwner Then form.Owner = Nothing
         End Try
     End Function
 

@@ -17,6 +17,10 @@ Public Class ExampleMenu
         NextFormOpen(btn01.FormID)
     End Sub
 
+    Private Sub ExampleMenu_F12KeyDown() Handles MyBase.F12KeyDown
+        Me.Close()
+    End Sub
+
 End Class
 
 ''' <summary>A tree input screen with two pages (基本, 明細) moved by the tree or the previous/next buttons.</summary>
@@ -28,6 +32,10 @@ Public Class ExampleTreeInput
         For Each page In {New ExamplePage With {.Name = "pgeKihon", .Text = "基本"}, New ExamplePage With {.Name = "pgeMeisai", .Text = "明細"}}
             treBase.Nodes.Add(New UltraTreeNode("node_" & page.Name, page.Text) With {.Tag = page})
         Next
+    End Sub
+
+    Private Sub ExampleTreeInput_F12KeyDown() Handles MyBase.F12KeyDown
+        Me.Close()
     End Sub
 
 End Class

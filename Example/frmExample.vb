@@ -23,13 +23,12 @@ Public Class frmExample
         bankSearch = New JalnorexBankSearch(Me) With {.TargetControl = txtBank}
         Me.Text = "Pap05 Example"
         Me.Size = New Size(900, 400)
-        uclFunction.F1KeyText = "メニュー"
-        AddHandler uclFunction.F1KeyDown, Sub() OpenScreen("menu")
         uclFunction.F2KeyText = "ツリー入力"
         AddHandler uclFunction.F2KeyDown, Sub() OpenScreen("tree")
         uclFunction.F3KeyText = "銀行検索"
         AddHandler uclFunction.F3KeyDown, Sub() OpenScreen("bank")
         uclFunction.F4KeyText = "提出先"
+        uclFunction.F4Enabled = True
         AddHandler uclFunction.F4KeyDown, Sub() OpenScreen("guide")
         uclFunction.F5KeyText = "更新確認"
         AddHandler uclFunction.F5KeyDown, Sub() OpenScreen("update")
@@ -39,6 +38,8 @@ Public Class frmExample
         AddHandler uclFunction.F7KeyDown, Sub() OpenScreen("csv")
         uclFunction.F8KeyText = "提出先追加"
         AddHandler uclFunction.F8KeyDown, Sub() OpenScreen("teishutsusaki")
+        uclFunction.F9KeyText = "メニュー"
+        AddHandler uclFunction.F9KeyDown, Sub() OpenScreen("menu")
         uclFunction.F12KeyText = "終了"
         Me.Controls.AddRange(New Control() {New Label With {.Text = "銀行 (F3)", .Location = New Point(20, 23)}, txtBank,
             New Label With {.Text = "税目・提出先 (F4)", .Location = New Point(20, 58)}, txtZeimoku, txtTeishutsusaki, lblResult, uclFunction})
@@ -62,6 +63,8 @@ Public Class frmExample
             Case "bank"
                 bankSearch.ShowGuide()
             Case "guide"
+                eltaxGuide.ZeimokuKbn = txtZeimoku.Text
+                eltaxGuide.ChihoKokyoCode = txtTeishutsusaki.Text
                 eltaxGuide.DisplayGuide()
             Case "teishutsusaki"
                 Using dialog As New frmFwkDssELtaxTeishutsusakiSelect With {.ZeimokuKbn = txtZeimoku.Text, .ChihoKokyoCode = txtTeishutsusaki.Text}

@@ -47,6 +47,8 @@ Public Class GuideTests
         target.Focus()
         Dim g = Open(Of JalnorexGuideForm2)()
         Assert.NotNull(g)
+        g.SetBounds(g.Left + 30, g.Top + 20, g.Width + 40, g.Height)
+        Dim moved = g.Bounds
         For Each k In "982"
             Press(AscW(k))
         Next
@@ -59,6 +61,7 @@ Public Class GuideTests
         other.Focus()
         target.Focus()
         g = Open(Of JalnorexGuideForm2)()
+        Assert.Equal(moved, g.Bounds)
         Click(g, "btnCancel")
         Assert.Equal({"98202 True", "none False"}, closes)
         Assert.Null(Open(Of JalnorexGuideForm2)())
@@ -115,9 +118,9 @@ Public Class GuideTests
         For Each r In {({"47205", "宜野湾市"}), ({"47201", "那覇市"})}
             Sql("INSERT INTO M_CmmEltaxChihoKokyoInfo (ChihoKokyoCode, TodofukenCode, ShikuchosonName) VALUES (@p0, '47', @p1)", r(0), r(1))
         Next
-        For Each r In {({"47201", "472010", "那覇市役所"}), ({"47205", "472051", "宜野湾市役所"}), ({"47205", "472052", "宜野湾市東出張所"})}
+        For Each r In {({"47201", "472010", "那覇市役所", "99991231"}), ({"47205", "472051", "宜野湾市役所", "99991231"}), ({"47205", "472052", "宜野湾市東出張所", "99991231"}), ({"47207", "472070", "旧石垣市役所", "20101231"})}
             Sql("INSERT INTO M_CmmTeishutsuZeimokuZeijimusho (ChihoKokyoCode, ZeimokuKbn, ZeimuJimushoCode, ToriatsukaiShichoName, ORG2Name, YukoKigenFrom, YukoKigenTo, YukoKigenFromTax, YukoKigenToTax)" &
-                " VALUES (@p0, '504', @p1, @p2, @p2, '20000101', '99991231', '20000101', '99991231')", r(0), r(1), r(2))
+                " VALUES (@p0, '504', @p1, @p2, @p2, '20000101', @p3, '20000101', '99991231')", r(0), r(1), r(2), r(3))
         Next
         FormController.Instance.UserContext = New UserContextData With {.JimushoID = "Jalnorex00"}
         Return FormController.Instance.UserContext
@@ -140,6 +143,7 @@ Public Class GuideTests
         Dim rows = Enumerable.Range(0, sheet.MaxMRows).Select(Function(r) sheet(r, 1, 0).Text & sheet(r, 2, 0).Text).ToList()
         Assert.All(rows, Sub(r) Assert.StartsWith("504", r))
         Assert.Contains("50447205", rows)
+        Assert.DoesNotContain("50447207", rows)
         Click(g, "btnOK")
 
         Dim guide2 As New JalnorexGuide2ELtax With {.ParentForm = f, .TargetControl = target, .GuideViewName = "V_FwkGuideEltaxTeishutsusaki", .DataIndexTargetCode = 2, .DataIndexTargetName = 3}

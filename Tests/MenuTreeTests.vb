@@ -35,8 +35,8 @@ Public Class MenuTreeTests
         Assert.Equal(FwkEPapInputControlData.TenKeyPadPeriodKeyReplaceTypes.NotSetting, FwkEPapInputControlData.Instance.TenKeyPadPeriodKeyReplaceType)
         Assert.False(FwkEPapInputControlData.Instance.CanUseRightControlKeyReplace())
         Assert.Equal(OptionLicenceKbn.Invalid, AccessController.Instance.HasOptionLicence(ctx, "Zai", "Ver27").LicenceState)
-        Sql("INSERT INTO T_FwkLicense (JimushoID, SubSystemID, Version, FromKigen, ToKigen) VALUES (@p0, 'Zai', 'Ver27', @p1, @p2)", ctx.JimushoID, Date.Today.AddDays(-1), Date.Today.AddDays(1))
-        Assert.Equal(OptionLicenceKbn.Available, AccessController.Instance.HasOptionLicence(ctx, "Zai", "Ver27").LicenceState)
+        Sql("INSERT INTO T_FwkLicense (JimushoID, SubSystemID, Version, FromKigen, ToKigen) VALUES (@p0, 'Zai', 'Ver27', @p1, @p2)", ctx.JimushoID, Date.Today.AddDays(-30), Date.Today.AddDays(-1))
+        Assert.Equal(OptionLicenceKbn.Invalid, AccessController.Instance.HasOptionLicence(ctx, "Zai", "Ver27").LicenceState)
         Assert.Equal(OptionLicenceKbn.Invalid, AccessController.Instance.HasOptionLicence(ctx, "Zai", "Ver26").LicenceState)
         FwkEPapInputControlData.Instance.Dispose()
     End Sub

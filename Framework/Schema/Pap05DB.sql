@@ -734,4 +734,6 @@ GO
 CREATE VIEW V_FwkGuideEltaxTeishutsusaki AS
 SELECT ZeimokuKbn AS NarrowCode, ZeimokuKbn AS NarrowName, ChihoKokyoCode AS Code, ToriatsukaiShichoName AS Name, ZeimuJimushoCode
 FROM M_CmmTeishutsuZeimokuZeijimusho
+WHERE YukoKigenFrom <= CONVERT(NVARCHAR(8), GETDATE(), 112) AND YukoKigenTo >= CONVERT(NVARCHAR(8), GETDATE(), 112)
+  AND YukoKigenFromTax <= CONVERT(NVARCHAR(8), GETDATE(), 112) AND YukoKigenToTax >= CONVERT(NVARCHAR(8), GETDATE(), 112)
 GO

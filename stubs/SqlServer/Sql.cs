@@ -302,6 +302,23 @@ static class Rewriter
             t.RemoveRange(i, j - i + 1); t.InsertRange(i, head); i += head.Count - 1;
         }
 
+        // CONVERT(type, date, 112) gives the date as yyyyMMdd.
+        for (int i = t.Count - 1; i >= 0; i--)
+        {
+            if (t[i].U != "CONVERT" || i + 1 >= t.Count || t[i + 1].S != "(") continue;
+            int d = 0, c1 = -1, c2 = -1, e = i + 1;
+            for (; e < t.Count; e++)
+            {
+                if (t[e].K == 'p' && t[e].S == "(") d++;
+                else if (t[e].K == 'p' && t[e].S == ")" && --d == 0) break;
+                else if (d == 1 && t[e].K == 'p' && t[e].S == ",") { if (c1 < 0) c1 = e; else c2 = e; }
+            }
+            if (c2 < 0 || e != c2 + 2 || t[c2 + 1].S != "112") continue;
+            t.RemoveRange(c2, 2);
+            t.RemoveRange(i, c1 - i + 1);
+            t.InsertRange(i, new[] { new T('r', "strftime"), new T('p', "("), new T('s', "%Y%m%d"), new T('p', ",") });
+        }
+
         bool create = t.Count > 1 && t[0].U == "CREATE" && t[1].U == "TABLE";
         int pkCount = t.Count(x => x.U == "PRIMARY");
         var o = new List<string>(); var limits = new Dictionary<int, string>();

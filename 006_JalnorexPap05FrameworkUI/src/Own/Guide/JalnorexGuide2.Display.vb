@@ -34,8 +34,10 @@ Partial Public Class JalnorexGuide2
         If m_GridGuidePositionSubkey Is Nothing Then m_GridGuidePositionSubkey = ""
 
         m_CloseRaised = False
-        m_GuideForm = CType(Activator.CreateInstance(If(m_GuideFormType, GetType(JalnorexGuideForm2))), JalnorexGuideForm2)
-        m_GuideForm.InitGuide(Me, TargetText, NarrowText, GuideData)
+        Dim GuideForm = CType(Activator.CreateInstance(If(m_GuideFormType, GetType(JalnorexGuideForm2))), JalnorexGuideForm2)
+        ' 初期配置で覚えた位置が上書きされないよう、移動・サイズ変更のイベントは置いてからつなぐ
+        GuideForm.InitGuide(Me, TargetText, NarrowText, GuideData)
+        m_GuideForm = GuideForm
         LoadGuideInfo()
         m_ParentForm.Focus()
     End Sub

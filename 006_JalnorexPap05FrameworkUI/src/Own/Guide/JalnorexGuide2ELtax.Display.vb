@@ -39,11 +39,13 @@ Partial Public Class JalnorexGuide2ELtax
         If m_GridGuidePositionSubkey Is Nothing Then m_GridGuidePositionSubkey = ""
 
         m_CloseRaised = False
-        m_GuideForm = CType(Activator.CreateInstance(If(m_GuideFormType, GetType(JalnorexGuideForm2ELtax))), JalnorexGuideForm2ELtax)
-        m_GuideForm.ZeimokuKbn = ZeimokuKbn
-        m_GuideForm.ChihoKokyoCode = ChihoKokyoCode
-        m_GuideForm.IsDssNofu = IsDssNofu
-        m_GuideForm.InitGuide(Me, TargetText, NarrowText, GuideData)
+        Dim GuideForm = CType(Activator.CreateInstance(If(m_GuideFormType, GetType(JalnorexGuideForm2ELtax))), JalnorexGuideForm2ELtax)
+        GuideForm.ZeimokuKbn = ZeimokuKbn
+        GuideForm.ChihoKokyoCode = ChihoKokyoCode
+        GuideForm.IsDssNofu = IsDssNofu
+        ' 初期配置で覚えた位置が上書きされないよう、移動・サイズ変更のイベントは置いてからつなぐ
+        GuideForm.InitGuide(Me, TargetText, NarrowText, GuideData)
+        m_GuideForm = GuideForm
         LoadGuideInfo()
         m_ParentForm.Focus()
     End Sub

@@ -144,6 +144,11 @@ Public Class LoginLogicTests
         Dim g1 As String = gw.InsertBoard(c, "t1", "c1", True)
         Threading.Thread.Sleep(20)
         Dim g2 As String = gw.InsertBoard(c, "t2", "c2", False)
+        Dim o = Ctx("u1", "O" & Id.Substring(1))   ' the same user ID in another office, which has read its post
+        Dim g3 As String = gw.InsertBoard(o, "t3", "c3", False)
+        Dim otherRead As DataSet = gw.GetData(o)
+        otherRead.Tables(0).Rows(0)("ReadFlg") = 1
+        gw.UpdateUser(o, otherRead)
         Try
             Assert.Equal({"t2", "t1"}, Col(gw.GetData(c), "Title"))
             Assert.Equal("t2", gw.GetDataForStatusBar(c))
@@ -159,8 +164,10 @@ Public Class LoginLogicTests
             Assert.Equal(1, gw.DeleteUser(c, "u9", Nothing, Nothing))
             Assert.Equal(2, gw.DeleteData(c, New ArrayList From {g1, g2}))
             Assert.Empty(Col(gw.GetData(c), "Title"))
+            Assert.Equal("", gw.GetDataForStatusBar(o))   ' still read there
         Finally
             gw.DeleteData(c, New ArrayList From {g1, g2})
+            gw.DeleteData(o, New ArrayList From {g3})
         End Try
     End Sub
 

@@ -115,12 +115,14 @@ Public Class MenuTests
         Sql("INSERT INTO M_FwkManagementPermission (JimushoID, UserID) VALUES (@p0, 'u1')", ctx.JimushoID)
         Sql("INSERT INTO T_FwkVersionHistory (JimushoID, SubSystemID, Revision, DataVersion) VALUES (@p0, 'Nky', '25.2014.1.1', 1)", ctx.JimushoID)
         Sql("INSERT INTO T_FwkSubSystemPassword (JimushoID, KomonsakiID, SubSystemID, Password) VALUES (@p0, 'K1', 'Nky', 'pw')", ctx.JimushoID)
-        For Each answers In {({"x", "pw"}), ({Nothing})}
+        FormController.Instance.UserContext = New UserContextData With {.JimushoID = ctx.JimushoID, .SubSystemID = "Fwk"}   ' the login's context: the menu's own is asked
+        For Each answers In {({"", "pw"}), ({Nothing})}
             Dim m As New TestMenu("frmNkyMenu", ctx)
             Dim shown = WithDialogs(Sub() m.Show(),
                                     Sub(f)
                                         If Not TypeOf f Is frmFwkSubSystemPassword Then Return
                                         For Each a In answers
+                                            If f.DialogResult = DialogResult.OK Then Exit For
                                             If a Is Nothing Then CType(f.CancelButton, Button).PerformClick() : Exit For
                                             Find(f, "txtPassword").Text = a
                                             CType(f.AcceptButton, Button).PerformClick()

@@ -27,6 +27,10 @@ Public Class UIControlsTests
     End Function
     <DllImport("libXtst.so.6")> Friend Shared Function XTestFakeKeyEvent(ByVal d As IntPtr, ByVal keycode As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
     End Function
+    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeMotionEvent(ByVal d As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
+    End Function
+    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeButtonEvent(ByVal d As IntPtr, ByVal button As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
+    End Function
     Friend Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
     Private Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
 
@@ -64,6 +68,16 @@ Public Class UIControlsTests
     Friend Shared Sub Key(ByVal keysym As Integer, ByVal down As Boolean)
         XTestFakeKeyEvent(X, XKeysymToKeycode(X, New IntPtr(keysym)), down, IntPtr.Zero)
         Pump(50)
+    End Sub
+
+    ''' <summary>A real left click at the middle of the control (XTest).</summary>
+    Friend Shared Sub MouseClick(ByVal c As Control)
+        Dim p = c.PointToScreen(New Point(c.Width \ 2, c.Height \ 2))
+        XTestFakeMotionEvent(X, -1, p.X, p.Y, IntPtr.Zero)
+        For Each down In {True, False}
+            XTestFakeButtonEvent(X, 1, down, IntPtr.Zero)
+            Pump(50)
+        Next
     End Sub
 
     Friend Shared Sub Press(ByVal keysym As Integer)
@@ -135,33 +149,49 @@ Public Class UIControlsTests
         s.LoadTemplate(ms)
         s.MaxMRows = 1
         Dim pos As New MPosition(0, 0, 0)
-        s(pos).Editor = New NumberEditor With {.MaxValue = 99999D}
+        s(pos).Editor = New NumberEditor With {.MaxValue = 999999D}
         s(pos).Value = 12D
         Dim f = NewForm(s)
         s.Focus()
         s.ActivePosition = pos
         Press(XK_KP_Multiply)
-        Assert.Equal(1200D, CDec(s(pos).Value))
-        Press(XK_KP_Multiply)   ' 120000 > MaxValue: left as it is
-        Assert.Equal(1200D, CDec(s(pos).Value))
+        Assert.Equal(1200D, CDec(s(pos).Value))   ' once: the key reaches the sheet one time
+        Assert.False(s.IsCurrentCellInEditMode)
+        Press(XK_KP_Multiply)
+        Assert.Equal(120000D, CDec(s(pos).Value))
+        Press(XK_KP_Multiply)   ' 12000000 > MaxValue: left as it is
+        Assert.Equal(120000D, CDec(s(pos).Value))
         f.Close()
     End Sub
 
     <Fact>
     Public Sub ItemHelpModeMakesAClickShowHelpInsteadOfActing()
         Dim btn As New JalnorexButton With {.Name = "btnRun", .Text = "実行"}
-        Dim f = NewForm(btn)
-        Dim clicked As Boolean
-        AddHandler btn.Click, Sub() clicked = True
+        Dim chk As New JalnorexCheckEditor With {.Name = "chkUse", .Text = "使用", .Left = 100}
+        Dim grp As New JalnorexGroupBox With {.Name = "grpArea", .Left = 220, .Size = New Size(120, 80)}
+        Dim d As New JalnorexDateTimeEditor5 With {.Top = 100}
+        Dim f = NewForm(btn, chk, grp, d)
+        Dim clicked As New List(Of String)
+        For Each c As Control In {btn, chk, grp}
+            Dim name = c.Name
+            AddHandler c.Click, Sub() clicked.Add(name)
+        Next
         HelpController.Instance.SetItemHelpMode(f)
         Assert.Same(Cursors.Help, btn.Cursor)
         btn.PerformClick()
         Application.DoEvents()
-        Assert.False(clicked)
         Assert.False(HelpController.Instance.IsItemHelp)
         Assert.Same(Cursors.Arrow, btn.Cursor)
         Dim help = f.OwnedForms.Single()
         Assert.Equal("この項目のヘルプはありません。", help.Controls("txtHelp").Text)
+        For Each c As Control In {btn, chk, grp}   ' a real click: the mode lasts until the click is over, so nothing acts
+            HelpController.Instance.SetItemHelpMode(f)
+            MouseClick(c)
+            Assert.False(HelpController.Instance.IsItemHelp)
+        Next
+        Assert.Empty(clicked)
+        Assert.False(chk.Checked)
+        Assert.All({d, d.cmbYear, d.cmbMonth, d.cmbDay}, Sub(c) Assert.NotSame(Cursors.Help, c.Cursor))   ' the date editor's combos too
         f.Close()
     End Sub
 

@@ -66,7 +66,7 @@ Public Class FwkMessageBoardLogic
     ''' ユーザーの既読を削除する (呼び出し元の接続とトランザクションで)
     ''' </summary>
     Public Function DeleteUser(ByVal userContext As UserContextData, ByVal currentUserID As String, ByVal con As SqlConnection, ByVal trans As SqlTransaction) As Integer
-        Return New MessageBoardDac().DeleteUser(currentUserID, con, trans, 0)
+        Return New MessageBoardDac().DeleteUser(userContext.JimushoID, currentUserID, con, trans, 0)
     End Function
 
     Public Function RenameUser(ByVal userContext As UserContextData, ByVal currentUserID As String, ByVal afterUserID As String, ByVal con As SqlConnection, ByVal trans As SqlTransaction) As Integer

@@ -44,8 +44,8 @@ Namespace DataAccess
             Return ExecUpdate(con, tran, "INSERT INTO T_FwkMessageBoardUser (MessageBoardGUID, UserID, ReadFlg) VALUES (@MessageBoardGUID, @UserID, @ReadFlg)", pc, timeout)
         End Function
 
-        Public Function DeleteUser(ByVal userID As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As Integer
-            Return ExecUpdate(con, tran, "DELETE FROM T_FwkMessageBoardUser WHERE UserID = @UserID", Parameters(Nothing, Nothing, userID), timeout)
+        Public Function DeleteUser(ByVal jimushoID As String, ByVal userID As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As Integer
+            Return ExecUpdate(con, tran, "DELETE FROM T_FwkMessageBoardUser WHERE UserID = @UserID AND " & OfficePosts, Parameters(jimushoID, Nothing, userID), timeout)
         End Function
 
         ''' <summary>
@@ -54,9 +54,12 @@ Namespace DataAccess
         Public Function RenameUser(ByVal jimushoID As String, ByVal userID As String, ByVal afterUserID As String, ByVal con As SqlConnection, ByVal tran As SqlTransaction, ByVal timeout As Integer) As Integer
             Dim pc As ParameterCollection = Parameters(jimushoID, Nothing, userID)
             pc.Add("@AfterUserID", afterUserID)
-            Return ExecUpdate(con, tran, "UPDATE T_FwkMessageBoardUser SET UserID = @AfterUserID WHERE UserID = @UserID", pc, timeout) +
+            Return ExecUpdate(con, tran, "UPDATE T_FwkMessageBoardUser SET UserID = @AfterUserID WHERE UserID = @UserID AND " & OfficePosts, pc, timeout) +
                 ExecUpdate(con, tran, "UPDATE T_FwkMessageBoard SET RegistUserID = @AfterUserID WHERE JimushoID = @JimushoID AND RegistUserID = @UserID", pc, timeout)
         End Function
+
+        ''' <summary>既読は事務所 (@JimushoID) の掲示のものだけ</summary>
+        Private Const OfficePosts As String = "MessageBoardGUID IN (SELECT MessageBoardGUID FROM T_FwkMessageBoard WHERE JimushoID = @JimushoID)"
 
         Private Shared Function BoardParameters(ByVal jimushoID As String, ByVal messageBoardGUID As String, ByVal title As String, ByVal contents As String, ByVal jimushoNameAddKbn As Boolean, ByVal userID As String) As ParameterCollection
             Dim pc As ParameterCollection = Parameters(jimushoID, messageBoardGUID, userID)

@@ -328,6 +328,23 @@ namespace GrapeCity.Win.ElTabelle
             return false;
         }
 
+        bool dropChar;
+        /// <summary>A key typed on the grid while no cell is edited reaches KeyDown and KeyUp once, and starts no edit
+        /// by itself (the grid would start the edit, hand the key to the editor and then raise KeyDown too); the
+        /// character of a key that KeyDown handles is dropped, any other starts the edit as before.</summary>
+        protected override bool ProcessKeyEventArgs(ref Message m)
+        {
+            const int WM_KEYDOWN = 0x100, WM_KEYUP = 0x101, WM_CHAR = 0x102;
+            if (m.Msg == WM_CHAR && dropChar) { dropChar = false; return true; }
+            if (m.Msg == WM_KEYDOWN) dropChar = false;
+            if ((m.Msg != WM_KEYDOWN && m.Msg != WM_KEYUP) || IsCurrentCellInEditMode) return base.ProcessKeyEventArgs(ref m);
+            var e = new KeyEventArgs((Keys)m.WParam.ToInt32() | ModifierKeys);
+            if (m.Msg == WM_KEYUP) { OnKeyUp(e); return e.Handled; }
+            OnKeyDown(e);
+            dropChar = e.Handled || e.SuppressKeyPress;
+            return e.Handled;
+        }
+
         /// <summary>Shortcuts first; then Enter/Tab move to the next cell (Shift: previous), Escape cancels the edit, and the grid's own keys.</summary>
         protected override void OnKeyDown(KeyEventArgs e)
         {

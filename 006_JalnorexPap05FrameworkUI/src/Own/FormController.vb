@@ -47,14 +47,14 @@ Public Class FormController
         Return True
     End Function
 
-    ''' <summary>フォームをモーダルで開く (ユーザーコンテキストと受け渡しデータを渡し、開いている間は owner の HasModal を立てる)</summary>
+    ''' <summary>フォームをモーダルで開く (owner のユーザーコンテキストと受け渡しデータを渡し、開いている間は owner の HasModal を立てる)</summary>
     Public Function ShowDialog(ByVal form As Form, ByVal owner As IWin32Window, ByVal holder As DataHolder) As DialogResult
         Dim base As FormBase = TryCast(form, FormBase)
+        Dim ownerBase As FormBase = TryCast(owner, FormBase)
         If base IsNot Nothing Then
-            If base.UserContext Is Nothing Then base.UserContext = Me.UserContext
+            If base.UserContext Is Nothing Then base.UserContext = If(ownerBase IsNot Nothing AndAlso ownerBase.UserContext IsNot Nothing, ownerBase.UserContext, Me.UserContext)
             base.DataHolder = holder
         End If
-        Dim ownerBase As FormBase = TryCast(owner, FormBase)
         If ownerBase IsNot Nothing Then ownerBase.HasModal = True
         Try
             Return form.ShowDialog(owner)

@@ -37,12 +37,39 @@ Public Class HelpController
         m_IsItemHelp = False
     End Sub
 
-    ''' <summary>コントロールの項目ヘルプを表示し、項目ヘルプモードを終える</summary>
+    ''' <summary>
+    ''' コントロールの項目ヘルプを表示し、項目ヘルプモードを終える。マウスのボタンが押されたままなら、
+    ''' そのクリックが終わる (ボタンが離されて処理される) までモードを続け、クリックでコントロールが動かないようにする
+    ''' </summary>
     Public Sub ShowItemHelp(ByVal control As Control)
         Dim form As FormBase = TryCast(control.FindForm(), FormBase)
-        Me.ClearItemHelpMode(form)
+        If System.Windows.Forms.Control.MouseButtons = MouseButtons.None OrElse form Is Nothing Then
+            Me.ClearItemHelpMode(form)
+        Else
+            Application.AddMessageFilter(New ClickEndFilter(form))
+        End If
         Me.ShowHelp(form, control.Name)
     End Sub
+
+    ''' <summary>ボタンが離されたら、その処理 (Click) の後で項目ヘルプモードを終える</summary>
+    Private Class ClickEndFilter
+        Implements IMessageFilter
+
+        Private ReadOnly m_Form As FormBase
+
+        Public Sub New(ByVal form As FormBase)
+            m_Form = form
+        End Sub
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            ' WM_LBUTTONUP, WM_RBUTTONUP, WM_MBUTTONUP
+            If m.Msg = &H202 OrElse m.Msg = &H205 OrElse m.Msg = &H208 Then
+                Application.RemoveMessageFilter(Me)
+                m_Form.BeginInvoke(New MethodInvoker(Sub() HelpController.Instance.ClearItemHelpMode(m_Form)))
+            End If
+            Return False
+        End Function
+    End Class
 
     ''' <summary>フォームのヘルプを表示する</summary>
     Public Sub ShowFormHelp(ByVal form As FormBase)

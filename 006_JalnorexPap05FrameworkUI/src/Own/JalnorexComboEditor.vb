@@ -75,13 +75,14 @@ Public Class JalnorexComboEditor
 
     Public Sub SetHelpCursor() Implements IJalnorexHelpControl.SetHelpCursor
         If HelpController.Instance.IsItemHelp Then Exit Sub
-        Me.holdCursor = Me.Cursor
+        ' 親から受け継いだカーソル (親が先にヘルプ用にしていることがある) は覚えず、解除で親のものに戻す
+        Me.holdCursor = If(Me.Parent IsNot Nothing AndAlso Me.Cursor Is Me.Parent.Cursor, Nothing, Me.Cursor)
         Me.Cursor = Cursors.Help
     End Sub
 
     Public Sub ClearHelpCursor() Implements IJalnorexHelpControl.ClearHelpCursor
         If Not HelpController.Instance.IsItemHelp Then Exit Sub
-        Me.Cursor = Me.holdCursor
+        If Me.holdCursor Is Nothing Then Me.ResetCursor() Else Me.Cursor = Me.holdCursor
     End Sub
 #End Region
 

@@ -305,13 +305,13 @@ static class Rewriter
         // CONVERT(type, date, 112) gives the date as yyyyMMdd.
         for (int i = t.Count - 1; i >= 0; i--)
         {
-            if (t[i].U != "CONVERT" || i + 1 >= t.Count || t[i + 1].S != "(") continue;
+            if (t[i].U != "CONVERT" || !Is(i + 1, "(")) continue;
             int d = 0, c1 = -1, c2 = -1, e = i + 1;
             for (; e < t.Count; e++)
             {
-                if (t[e].K == 'p' && t[e].S == "(") d++;
-                else if (t[e].K == 'p' && t[e].S == ")" && --d == 0) break;
-                else if (d == 1 && t[e].K == 'p' && t[e].S == ",") { if (c1 < 0) c1 = e; else c2 = e; }
+                if (Is(e, "(")) d++;
+                else if (Is(e, ")") && --d == 0) break;
+                else if (d == 1 && Is(e, ",")) { if (c1 < 0) c1 = e; else c2 = e; }
             }
             if (c2 < 0 || e != c2 + 2 || t[c2 + 1].S != "112") continue;
             t.RemoveRange(c2, 2);

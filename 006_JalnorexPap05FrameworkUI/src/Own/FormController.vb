@@ -24,8 +24,7 @@ Public Class FormController
     ''' クラス情報に無ければエラーメッセージを出して False
     ''' </summary>
     Public Function Open(ByVal formID As String, ByVal owner As IWin32Window, ByVal holder As DataHolder) As Boolean
-        Dim ownerBase As FormBase = TryCast(owner, FormBase)
-        Dim context As UserContextData = If(ownerBase IsNot Nothing AndAlso ownerBase.UserContext IsNot Nothing, ownerBase.UserContext, Me.UserContext)
+        Dim context As UserContextData = OwnerContext(owner)
         Dim info As ClassInfoData = Nothing
         For Each data As ClassInfoData In If(New ServiceGateway.FwkClassInfoLogicGW().GetClassInfoAboutForm(context).ClassInfoDatas, New ClassInfoData() {})
             If data.ClassName = formID AndAlso data.SubSystemVersion <= context.SubSystemVersion Then info = data
@@ -50,17 +49,23 @@ Public Class FormController
     ''' <summary>フォームをモーダルで開く (owner のユーザーコンテキストと受け渡しデータを渡し、開いている間は owner の HasModal を立てる)</summary>
     Public Function ShowDialog(ByVal form As Form, ByVal owner As IWin32Window, ByVal holder As DataHolder) As DialogResult
         Dim base As FormBase = TryCast(form, FormBase)
-        Dim ownerBase As FormBase = TryCast(owner, FormBase)
         If base IsNot Nothing Then
-            If base.UserContext Is Nothing Then base.UserContext = If(ownerBase IsNot Nothing AndAlso ownerBase.UserContext IsNot Nothing, ownerBase.UserContext, Me.UserContext)
+            If base.UserContext Is Nothing Then base.UserContext = OwnerContext(owner)
             base.DataHolder = holder
         End If
+        Dim ownerBase As FormBase = TryCast(owner, FormBase)
         If ownerBase IsNot Nothing Then ownerBase.HasModal = True
         Try
             Return form.ShowDialog(owner)
         Finally
             If ownerBase IsNot Nothing Then ownerBase.HasModal = False
         End Try
+    End Function
+
+    ''' <summary>owner (FormBase) のユーザーコンテキスト。無ければログイン中のもの</summary>
+    Private Function OwnerContext(ByVal owner As IWin32Window) As UserContextData
+        Dim ownerBase As FormBase = TryCast(owner, FormBase)
+        Return If(ownerBase IsNot Nothing AndAlso ownerBase.UserContext IsNot Nothing, ownerBase.UserContext, Me.UserContext)
     End Function
 
 End Class

@@ -4,7 +4,7 @@ export MONO_IOMAP=all
 export NTLM_USER_FILE="$ROOT/stubs/SqlServer/ntlm_user"
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
-  pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & }
+  pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 -noreset >/dev/null 2>&1 & }
   for _ in $(seq 50); do [ -S /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
 fi
 # Under Mono the native BFupPro component can't be created: its managed stand-in takes the place of 001's build.

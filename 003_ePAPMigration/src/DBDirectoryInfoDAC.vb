@@ -4,7 +4,7 @@ Public Class DBDirectoryInfoDac
 
     Public Function GetDBDataDirectoryNameMaster(ByVal con As ADODB.Connection) As String
         Dim FilePath, sql As String
-        Dim rs As ADODB.Recordset
+        Dim rs As ADODB.Recordset = Nothing
         Try
             ' The lowest fileid is master's primary data file.
             sql = "SELECT TOP 1 filename FROM [master].[sys].[sysfiles]  ORDER BY fileid"
@@ -14,6 +14,8 @@ Public Class DBDirectoryInfoDac
             Return IO.Path.GetDirectoryName(FilePath)
         Catch ex As Exception
             Throw ex
+        Finally
+            If rs IsNot Nothing AndAlso rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
         End Try
     End Function
 

@@ -7,9 +7,17 @@ namespace ADODB {
 
         internal readonly List<object[]> Rows = new List<object[]>();
 
+        public ObjectStateEnum State { get; private set; } = ObjectStateEnum.adStateOpen;
+
         /// <summary>The fields of the current record, which is the first one.</summary>
         public Fields Fields {
             get { return new Fields(Rows[0]); }
+        }
+
+        /// <summary>Releases the rows; the recordset is closed afterwards.</summary>
+        public void Close() {
+            Rows.Clear();
+            State = ObjectStateEnum.adStateClosed;
         }
     }
 

@@ -155,13 +155,11 @@ Public Class ModAdo
             Dim previousDBInfoDs As DataSet
             Dim bakFileInfoDs As DataSet
             Dim rows() As DataRow
-            Dim maindb As String
-            Dim logdb As String
+            Dim maindb As String = ""
+            Dim logdb As String = ""
             Dim mainPath As String
             Dim logPath As String
             Try
-                '最新のDBFileの取得を試行する。対象のDBが存在しない場合はNothingが返る。
-                previousDBInfoDs = oDBDirDac.GetDBInfoPAP05(dbname, con)       'パラメータにPAP05DBを指定するとMDFのnameを返す
                 bakFileInfoDs = oDBDirDac.GetbakFileInfo(FilePath, bkNo, con)
                 ' Sorting by FileId puts the data file first and the log second. Exactly these two
                 ' files are expected.
@@ -169,6 +167,8 @@ Public Class ModAdo
 
                 maindb = NullReplace.NStr(rows(0)("LogicalName"))
                 logdb = NullReplace.NStr(rows(1)("LogicalName"))
+                '最新のDBFileの取得を試行する。対象のDBが存在しない場合はNothingが返る。
+                previousDBInfoDs = oDBDirDac.GetDBInfoPAP05(dbname, con)       'パラメータにPAP05DBを指定するとMDFのnameを返す
                 ' The database's current file locations are reused, so the restore overwrites them
                 ' in place.
                 mainPath = NullReplace.NStr(previousDBInfoDs.Tables("DBInfo").Rows(0)("filename"))
@@ -179,9 +179,14 @@ Public Class ModAdo
                 Dim dbFolderPath As String = oDBDirDac.GetDBDataDirectoryNameMaster(con)
                 ' The fallback applies when the lookup fails, for example when the database does
                 ' not exist yet. For dbname X the files go to the default data folder as X.mdf and
-                ' X_log.ldf. MOVE then works only if the backup's logical names are X and X_log.
-                maindb = NullReplace.NStr(dbname)
-                logdb = NullReplace.NStr(dbname) & "_log"
+                ' X_log.ldf. Logical names already read from the backup are kept; X and X_log are
+                ' used only when they could not be read.
+                If maindb = "" Then
+                    maindb = NullReplace.NStr(dbname)
+                End If
+                If logdb = "" Then
+                    logdb = NullReplace.NStr(dbname) & "_log"
+                End If
                 mainPath = dbFolderPath & "\" & NullReplace.NStr(dbname) & ".mdf"
                 logPath = dbFolderPath & "\" & NullReplace.NStr(dbname) & "_log.ldf"
 

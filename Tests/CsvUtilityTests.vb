@@ -51,6 +51,11 @@ Public Class CsvUtilityTests
         Assert.Equal(0, loaded.ErrInfos.Count)
         Assert.Equal("say ""hi"", ok", loaded.CsvData.Rows(0)(1))
         Assert.Equal("""", loaded.CsvData.Rows(0)(2))
+
+        ' StartRow 0 begins at the first record, as in LoadCsv.
+        Dim fromZero = util.LoadCsvEx(file, False, New CsvFormat With {.StartRow = 0}, False)
+        Assert.Equal(0, fromZero.ErrInfos.Count)
+        Assert.Equal("say ""hi"", ok", fromZero.CsvData.Rows(0)(1))
     End Sub
 
     <Fact>

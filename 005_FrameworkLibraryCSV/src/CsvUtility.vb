@@ -689,7 +689,7 @@ Public Class CsvUtility
         If lstReturn.Count <> 0 Then
             ' With isFittingFirstLine True, or when there are fewer records than StartRow, the
             ' first record sets the column count. Otherwise the record at StartRow sets it.
-            If isFittingFirstLine Or lstReturn.Count < format.StartRow Then
+            If isFittingFirstLine Or format.StartRow < 1 Or lstReturn.Count < format.StartRow Then
                 rowData = CType(lstReturn(0), String())
             Else
                 rowData = CType(lstReturn(format.StartRow - 1), String())

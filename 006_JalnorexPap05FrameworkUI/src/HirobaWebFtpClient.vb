@@ -22,7 +22,7 @@ Partial Public Class HirobaWebFtpClient
 	''' <summary>コンストラクタ</summary>
 	''' <param name="p_progress">進捗情報</param>
        Public Sub New(ByVal p_progress As Long)
-		' Percent (0 to 100) for uploads and for component progress, but a running buffer
+		' Percent (0 to 100) for uploads and for component progress, but a running byte
 		' count from the built-in download. The default constructor leaves it 0.
 		m_progress = p_progress
        End Sub
@@ -408,6 +408,8 @@ Private Function Upload(ByVal ftpFileName As String, ByVal passive As Boolean) A
 
 	If Not IO.File.Exists(ftpFileName) Then
 		result = GetResultCode(FtpResultCode.FtpIOErr)
+		RaiseComplete()
+		Return result
 	End If
 	' Only the file name is sent to the server, so the local folder never appears in the
 	' remote path.
@@ -416,9 +418,11 @@ Private Function Upload(ByVal ftpFileName As String, ByVal passive As Boolean) A
 	'// フォルダ指定が無いことを前提に、直接操作する
 	If Not ReadyConnect(fi.Name, Net.WebRequestMethods.Ftp.UploadFile, passive) Or m_ConnectionState = ConnectionState.Disconnect Then
 		result = GetResultCode(FtpResultCode.FtpUrlErr)
+		RaiseComplete()
+		Return result
 	End If
-	' If no request object has been created yet, this throws NullReferenceException. The
-	' public Upload catches it to retry.
+	' ReadyConnect has created the request object above. The public Upload catches a
+	' NullReferenceException to retry.
 	m_Connection.ContentLength = fi.Length
 
 	' The VB upper bound gives 65 bytes, and the reads fill at most the first 64.
@@ -448,8 +452,8 @@ Private Function Upload(ByVal ftpFileName As String, ByVal passive As Boolean) A
 					End If
 				Loop While bytes >= BUFFER_SIZE
 
-				RaiseProgress(fi.Length, fi.Length)
-				result = GetResultCode(FtpResultCode.FtpSuccess)
+				If fi.Length > 0 Then RaiseProgress(fi.Length, fi.Length)
+				If m_Cancel = False Then result = GetResultCode(FtpResultCode.FtpSuccess)
 				strm.Close()
 			End Using
 		Catch wex As WebException
@@ -614,6 +618,8 @@ Public Function DownLoad(ByVal dir As String, ByVal ftpFileName As String, ByVal
 	Dim result As Integer = GetResultCode(FtpResultCode.FtpNoExec)
 	If Not ReadyConnect(ftpFileName, Net.WebRequestMethods.Ftp.DownloadFile, passive) Or m_ConnectionState = ConnectionState.Disconnect Then
 		result = GetResultCode(FtpResultCode.FtpUrlErr)
+		RaiseComplete()
+		Return result
 	End If
 	If Not IO.Directory.Exists(dir) Then
 		result = GetResultCode(FtpResultCode.FtpDirNotFound)
@@ -634,11 +640,10 @@ Public Function DownLoad(ByVal dir As String, ByVal ftpFileName As String, ByVal
 					totalBytes = strm.Read(buff, 0, buff.Length)
 
 					Do Until totalBytes <= 0
-						' Adds 65 per read, whatever was actually read. Because 65 is odd,
-						' counter is a multiple of 1024 only every 1024 reads, for example at
-						' 66,560.
-						counter += buff.Length
-						If counter Mod 1024 = 0 Then
+						' Adds the bytes actually read, and reports each time the count
+						' passes a multiple of 1024.
+						counter += totalBytes
+						If counter Mod 1024 < totalBytes Then
 							' Sends the raw counter, not a percentage as the upload path does.
 							RaiseProgress(counter)
 							System.Windows.Forms.Application.DoEvents()
@@ -660,7 +665,7 @@ Public Function DownLoad(ByVal dir As String, ByVal ftpFileName As String, ByVal
 				End Using
 				strm.Close()
 			End Using
-			result = GetResultCode(FtpResultCode.FtpSuccess)
+			If m_Cancel = False Then result = GetResultCode(FtpResultCode.FtpSuccess)
 			webres.Close()
 		End Using ' webresシメ
 	Catch wex As WebException

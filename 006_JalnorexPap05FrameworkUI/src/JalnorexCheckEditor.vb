@@ -174,6 +174,7 @@ Public Class JalnorexCheckEditor
 			Case ContentAlignment.BottomRight
 				p.Graphics.DrawRectangle(framePen, p.ClipRectangle.Right - 11, p.ClipRectangle.Bottom - 11, 9, 9)
 		End Select
+		framePen.Dispose()
 	End Sub
 
 	''' <summary>

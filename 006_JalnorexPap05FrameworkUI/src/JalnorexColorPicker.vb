@@ -89,8 +89,8 @@ Public Class JalnorexColorPicker
 		' the order would save the focus colors instead.
 		Me.holdForeColor = Me.Appearance.ForeColor
 		Me.holdBackColor = Me.Appearance.BackColor
-		Me.ForeColor = Me.FocusForeColor
-		Me.BackColor = Me.FocusBackColor
+		Me.Appearance.ForeColor = Me.FocusForeColor
+		Me.Appearance.BackColor = Me.FocusBackColor
 	End Sub
 
 	''' <summary>

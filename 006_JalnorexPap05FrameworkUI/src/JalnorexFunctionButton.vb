@@ -185,6 +185,12 @@ Public Class JalnorexFunctionButton
                               newStringRect, _
                               SF)
 
+        myBrush.Dispose()
+        SF.Dispose()
+        If F IsNot myButton.Font Then
+            F.Dispose()
+        End If
+
     End Sub
 
     Private Sub JalnorexFunctionButton_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize

@@ -655,7 +655,7 @@ Public Class JalnorexGuideELtax
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <DefaultValue(True), _
+    <DefaultValue(False), _
     Description("ガイド表示時にビューテーブルから情報を取得する場合True、取得しない場合False"), _
     Category("Jalnorex")> _
     Public Property IsViewConnect() As Boolean
@@ -1204,10 +1204,9 @@ Public Class JalnorexGuideELtax
 
         ' A temporary guide form with empty target and narrowing texts is built only to compute
         ' the narrowing rows for TargetText. It is disposed before returning.
-        m_GuideForm = New JalnorexGuideFormELtax(Me, "", "", False)
-        Dim tmprtn As JalnorexGuideELtax.GuideRowData() = m_GuideForm.GetNarrowCondition(TargetText)
-        m_GuideForm.Dispose()
-        m_GuideForm = Nothing
+        Dim tmpForm As New JalnorexGuideFormELtax(Me, "", "", False)
+        Dim tmprtn As JalnorexGuideELtax.GuideRowData() = tmpForm.GetNarrowCondition(TargetText)
+        tmpForm.Dispose()
 
         Return tmprtn
 

@@ -476,6 +476,7 @@ Public Class JalnorexGuideFormELtax
         GuideMemoryStream = New IO.MemoryStream()
         ' The built template is passed to the grid through a memory stream.
         TemplateFileProcessor.Save(GuideMemoryStream, GuideTemplate)
+        GuideMemoryStream.Position = 0
         dgdGuide.LoadTemplate(GuideMemoryStream)
 
     End Sub

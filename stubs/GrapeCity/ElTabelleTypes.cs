@@ -179,7 +179,7 @@ namespace GrapeCity.Win.ElTabelle
     public static class TemplateFileProcessor
     {
         public static void Save(Stream stream, Template template) { new BinaryFormatter().Serialize(stream, template); }
-        internal static Template Load(Stream stream) { stream.Position = 0; return (Template)new BinaryFormatter().Deserialize(stream); }
+        internal static Template Load(Stream stream) { return (Template)new BinaryFormatter().Deserialize(stream); }
     }
 }
 

@@ -285,8 +285,7 @@ Private HirobaData As Framework.Data.HirobaLoginData
                         tmpLinkURL = Me.m_LinkURL
                         tmpLinkURL = tmpLinkURL.Replace("{#userid}", HirobaUserID)
                         tmpLinkURL = tmpLinkURL.Replace("{#password}", HirobaPassword)
-                        Using p As New System.Diagnostics.Process
-                            System.Diagnostics.Process.Start(tmpLinkURL)
+                        Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(tmpLinkURL)
                         End Using
                     Else
                         UIUtil.ShowInfomationMessage("サンプルIDが登録されていません。" & vbCrLf & "[トップメニュー]-[22 システム設定]-[05 サービス連携設定]でサンプルIDを確認してください。", MessageBoxButtons.OK, MessageBoxIcon.Information)

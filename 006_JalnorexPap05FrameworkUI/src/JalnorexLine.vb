@@ -34,7 +34,7 @@ Public Class JalnorexLine
     ''' <returns></returns>
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
-    <System.ComponentModel.DefaultValue(0)> _
+    <System.ComponentModel.DefaultValue(GetType(LineTypes), "Horizontal")> _
     <System.ComponentModel.Description("線の傾き方向（水平、垂直、右下がり、左下がり）を設定または参照する")> _
     Public Property LineType() As LineTypes
         Get
@@ -185,6 +185,7 @@ Public Class JalnorexLine
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
@@ -194,6 +195,7 @@ Public Class JalnorexLine
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Protected Overrides Sub OnMove(ByVal e As System.EventArgs)
+        MyBase.OnMove(e)
         Me.Invalidate()
     End Sub
 

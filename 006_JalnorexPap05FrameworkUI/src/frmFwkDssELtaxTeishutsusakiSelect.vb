@@ -468,11 +468,16 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
                 ChihoKokyoCode = Me.cboChihoKokyo.SelectedItem.Value.ToString
             End If
 
-            '税務事務所等コードの設定
-            ZeimuJimushoCode = Me.cboZeimuJimusho.SelectedItem.Value.ToString
+            If Me.cboZeimuJimusho.SelectedItem Is Nothing Then
+                ZeimuJimushoCode = String.Empty
+                TeishutsusakiName = String.Empty
+            Else
+                '税務事務所等コードの設定
+                ZeimuJimushoCode = Me.cboZeimuJimusho.SelectedItem.Value.ToString
 
-            '税務事務所等の名称を設定
-            TeishutsusakiName = Me.cboZeimuJimusho.SelectedItem.Description.ToString
+                '税務事務所等の名称を設定
+                TeishutsusakiName = Me.cboZeimuJimusho.SelectedItem.Description.ToString
+            End If
 
         Catch ex As Exception
             '予期せぬエラー
@@ -532,7 +537,9 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
 
         ' This raises cboChihoKokyo_SelectedIndexChanged, which updates the code box and rebuilds
         ' the office combo.
-        Me.cboChihoKokyo.SelectedIndex = 0
+        If Me.cboChihoKokyo.Items.Count <> 0 Then
+            Me.cboChihoKokyo.SelectedIndex = 0
+        End If
 
     End Sub
 

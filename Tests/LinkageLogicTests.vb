@@ -46,7 +46,7 @@ Public Class LinkageLogicTests
         Assert.Equal(2, CInt(gw.GetKomonsakiRenkeiStatus(Ctx, "K1")))
         Assert.Equal(3, CInt(gw.GetKomonsakiRenkeiInfo(Ctx, "K2").Tables(0).Rows(0)("RenkeiKbn")))
         Assert.Equal({"K1", "K2"}, gw.GetKomonsakiRenkeiList(Ctx).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("KomonsakiID").ToString()))
-        gw.DeleteKomonsakiRenkeiKbn(Ctx, "ignored", "K1")
+        gw.DeleteKomonsakiRenkeiKbn(Ctx, Ctx.JimushoID, "K1")
         Assert.Equal({"K2"}, gw.GetKomonsakiRenkeiList(Ctx).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("KomonsakiID").ToString()))
     End Sub
 

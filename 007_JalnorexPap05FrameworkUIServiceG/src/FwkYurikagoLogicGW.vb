@@ -89,8 +89,8 @@ Public Class FwkYurikagoLogicGW
 
     Public Sub DeleteKomonsakiRenkeiKbn(ByVal UserContext As Data.UserContextData, ByVal JimushoID As String, ByVal KomonsakiID As String)
 
-        ' The office ID sent is taken from UserContext.JimushoID.
-        Invoke(UserContext, "DeleteKomonsakiRenkeiKbn", UserContext.JimushoID, KomonsakiID)
+        ' The office ID sent is the JimushoID parameter.
+        Invoke(UserContext, "DeleteKomonsakiRenkeiKbn", JimushoID, KomonsakiID)
 
     End Sub
 

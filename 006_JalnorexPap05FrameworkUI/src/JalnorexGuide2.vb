@@ -540,7 +540,7 @@ Partial Public Class JalnorexGuide2
     ''' <summary>
     ''' ガイド表示時にビューテーブルから情報を取得する場合True、取得しない場合False
     ''' </summary>    
-    <DefaultValue(True)>
+    <DefaultValue(False)>
     <Category("Jalnorex")>
     <Description("ガイド表示時にビューテーブルから情報を取得する場合True、取得しない場合False")>
     Public Property IsViewConnect() As Boolean
@@ -905,17 +905,15 @@ Partial Public Class JalnorexGuide2
 
     Public Function GetNarrowCondition(ByVal TargetText As String) As System.Data.DataSet
         ' A temporary guide form is built only to compute the narrowing data and is disposed
-        ' before returning. It is assigned to m_GuideForm, which replaces any guide already held
-        ' there.
-        m_GuideForm = New JalnorexGuideForm2(Me, "", "", False)
+        ' before returning. A guide already open stays as it is.
+        Dim tmpForm As New JalnorexGuideForm2(Me, "", "", False)
 
-        Dim NarrowData As System.Data.DataSet = m_GuideForm.GetNarrowCondition(TargetText)
+        Dim NarrowData As System.Data.DataSet = tmpForm.GetNarrowCondition(TargetText)
 
         If myAsyncResult IsNot Nothing Then
             ParentForm.EndInvoke(myAsyncResult)
         End If
-        m_GuideForm.Dispose()
-        m_GuideForm = Nothing
+        tmpForm.Dispose()
         Return NarrowData
     End Function
 

@@ -820,7 +820,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
    <System.ComponentModel.Description("ガイド表示時にビューテーブルから情報を取得する場合True、取得しない場合False")> _
-    <System.ComponentModel.DefaultValue(True)> _
+    <System.ComponentModel.DefaultValue(False)> _
     Public Property IsViewConnect() As Boolean
         Get
             Return m_IsViewConnect
@@ -1408,8 +1408,8 @@ Partial Public Class JalnorexGuide2ELtax
     Public Function GetNarrowCondition(ByVal TargetText As String) As DataSet
         ' A temporary guide form is built only to compute the narrowing condition for
         ' TargetText. It is disposed before returning.
-        Me.m_GuideForm = New JalnorexGuideForm2ELtax(Me, "", "", False)
-        Dim rtnSet As DataSet = Me.m_GuideForm.GetNarrowCondition(TargetText)
+        Dim tmpForm As New JalnorexGuideForm2ELtax(Me, "", "", False)
+        Dim rtnSet As DataSet = tmpForm.GetNarrowCondition(TargetText)
 
         'GetActiveGuideDataでListにAddしている行数分のiasyncResultのEndinvokを終えていないかcallbackが終わっていない場合はここで終わらせる。
         If Not Me.myAsyncResult Is Nothing Then
@@ -1418,8 +1418,7 @@ Partial Public Class JalnorexGuide2ELtax
             Me.ParentForm.EndInvoke(Me.myAsyncResult)
         End If
 
-        Me.m_GuideForm.Dispose()
-        Me.m_GuideForm = Nothing
+        tmpForm.Dispose()
 
         Return rtnSet
     End Function

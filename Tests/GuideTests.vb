@@ -136,9 +136,9 @@ Public Class GuideTests
                                                   .GuideViewName = "V_FwkGuideEltaxTeishutsusaki", .GuideSize = New Drawing.Size(300, 330), .GridCodeWidth = 50, .GridNameWidth = 135}
         Dim got As New List(Of String)
         AddHandler guide.GuideClose, Sub(row, ok) got.Add(row.Code & " " & row.Name & " " & ok)
-        Assert.Equal("那覇市役所", guide.GetNarrowCondition("47201")(0).Name)
         guide.DisplayGuide()
         Dim g = Open(Of JalnorexGuideFormELtax)()
+        Assert.Equal("那覇市役所", guide.GetNarrowCondition("47201")(0).Name)
         Dim sheet = CType(Find(g, "dgdGuide"), GrapeCity.Win.ElTabelle.MultiRowSheet)
         Dim rows = Enumerable.Range(0, sheet.MaxMRows).Select(Function(r) sheet(r, 1, 0).Text & sheet(r, 2, 0).Text).ToList()
         Assert.All(rows, Sub(r) Assert.StartsWith("504", r))
@@ -149,9 +149,10 @@ Public Class GuideTests
         Dim guide2 As New JalnorexGuide2ELtax With {.ParentForm = f, .TargetControl = target, .GuideViewName = "V_FwkGuideEltaxTeishutsusaki", .DataIndexTargetCode = 2, .DataIndexTargetName = 3}
         Dim got2 As DataRow = Nothing
         AddHandler guide2.GuideClose, Sub(data, ok) got2 = data.Tables(0).Rows(0)
-        Assert.Equal(1, guide2.GetNarrowCondition("47201").Tables(0).Rows.Count)
         guide2.DisplayGuide(New FwkGuideLogicGW().GetELTaxTeishutsusakiInitValue(ctx, "504", "47201", ""))
-        Click(Open(Of JalnorexGuideForm2ELtax)(), "btnOK")
+        Dim g2 = Open(Of JalnorexGuideForm2ELtax)()
+        Assert.Equal(1, guide2.GetNarrowCondition("47201").Tables(0).Rows.Count)
+        Click(g2, "btnOK")
         Assert.Equal({"47201 那覇市役所 True"}, got)
         Assert.Equal({"472010", "", "47201", "那覇市役所"}, got2.ItemArray)
         f.Close()

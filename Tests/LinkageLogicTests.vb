@@ -2,7 +2,7 @@ Imports Jalnorex.Pap05.Framework.Data
 Imports Jalnorex.Pap05.Framework.Data.FwkConst
 Imports Jalnorex.Pap05.Framework.UI.ServiceGateway
 
-''' <summary>Issue 14: linkage settings, downloads, versions, licences and query notification through their gateways.</summary>
+''' <summary>Linkage settings, downloads, versions, licences and query notification through their gateways.</summary>
 Public Class LinkageLogicTests
 
     Private Const Cs As String = "Server=(local)\Pap05;Database=Pap05DB;Trusted_Connection=True;"

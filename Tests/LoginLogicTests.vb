@@ -7,7 +7,7 @@ Imports ePAPMigration
 Imports Level = Jalnorex.Pap05.Framework.Data.ExclusionResultData.ExclusionLevel
 Imports Param = Jalnorex.Pap05.Framework.Data.ExclusionResultData.ExclusionParameters
 
-''' <summary>Issue 13, through the gateways. Id: this run's office (or user) ID.</summary>
+''' <summary>Logins, users, record locks, client check-out, the message board, process logs and numbering, through the gateways. Id: this run's office (or user) ID.</summary>
 Public Class LoginLogicTests
 
     Private ReadOnly Id As String = "L" & Guid.NewGuid().ToString("N").Substring(0, 9)

@@ -6,7 +6,7 @@ Imports Jalnorex.Pap05.Framework.Data
 Imports Jalnorex.Pap05.Framework.UI
 Imports U = Tests.UIControlsTests
 
-''' <summary>Issue 7: a subsystem menu on MenuBase, the e-filing panel and the feature-mark button as a program hosts them (Xvfb).</summary>
+''' <summary>A subsystem menu on MenuBase, the e-filing panel and the feature-mark button as a program hosts them (Xvfb).</summary>
 Public Class MenuTests
 
     ''' <summary>A subsystem menu as a subsystem builds it: numbered buttons that open their forms, the e-filing panel, F2 handled.</summary>

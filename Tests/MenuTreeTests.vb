@@ -4,7 +4,7 @@ Imports Jalnorex.Pap05.Framework.Data
 Imports Jalnorex.Pap05.Framework.Data.FwkConst
 Imports Jalnorex.Pap05.Framework.UI
 
-''' <summary>Issue 7: menus, tree pages, update dialog and input-control settings as a program hosts them (Xvfb).</summary>
+''' <summary>Menus, tree pages, update dialog and input-control settings as a program hosts them (Xvfb).</summary>
 Public Class MenuTreeTests
 
     <Fact>

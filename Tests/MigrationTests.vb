@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports ePAPMigration
 
-''' <summary>Issue 5: ePAPMigration's start path and frmMain's backup / restore against the SQL Server stand-in.</summary>
+''' <summary>ePAPMigration's start path and frmMain's backup / restore against the SQL Server stand-in.</summary>
 Public Class MigrationTests
     Implements IDisposable
 

@@ -1,7 +1,7 @@
 Imports Jalnorex.Pap05.Framework.Data
 Imports Jalnorex.Pap05.Framework.UI.ServiceGateway
 
-''' <summary>Issue 4: the existing logic classes through their gateways, against the SQL Server stand-in.</summary>
+''' <summary>The existing logic classes through their gateways, against the SQL Server stand-in.</summary>
 Public Class StandInLogicTests
 
     Private ReadOnly Key As String = Guid.NewGuid().ToString("N").Substring(0, 9)

@@ -155,7 +155,7 @@ SELECT TodofukenCode AS NarrowCode, TodofukenCode AS NarrowName, ChihoKokyoCode 
 FROM M_CmmEltaxChihoKokyoInfo
 GO
 
--- Issue 13: system flags (ePAPSetupFlg, DwldSetupFlg, BackupExclusion)
+-- System flags (ePAPSetupFlg, DwldSetupFlg, BackupExclusion)
 CREATE TABLE M_FwkSystemFlag (
     FlagName NVARCHAR(50) NOT NULL PRIMARY KEY,
     FlagValue BIT NOT NULL
@@ -615,7 +615,7 @@ CREATE TABLE T_FwkSubSystemPassword (
 )
 GO
 
--- Issue 7: users with management permission (MenuBase F3), functions each user may use per subsystem (menu buttons)
+-- Users with management permission (MenuBase F3), functions each user may use per subsystem (menu buttons)
 CREATE TABLE M_FwkManagementPermission (
     JimushoID NVARCHAR(10) NOT NULL,
     UserID NVARCHAR(20) NOT NULL,
@@ -632,7 +632,7 @@ CREATE TABLE M_FwkFuncPermission (
 )
 GO
 
--- Issue 8: input guides (prefectures, bank categories and banks, eLTax destinations)
+-- Input guides (prefectures, bank categories and banks, eLTax destinations)
 CREATE TABLE M_CmmTodofukenCode (
     TodofukenCode NVARCHAR(2) NOT NULL PRIMARY KEY,
     TodofukenName NVARCHAR(10) NOT NULL

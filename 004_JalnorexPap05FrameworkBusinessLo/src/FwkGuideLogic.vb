@@ -72,10 +72,10 @@ Public Class FwkGuideLogic
 
         dsTeishutsuZeimokuZeijimushoInitValue = dac.GetTeishutsuZeimokuZeijimushoAll(userContext.JimushoID, chihoKokyoCodeTmp, "", "", "")
 
-        Dim condition_syouafuda As String = "YukoKigenFrom<='{0}' and YukoKigenTo>='{0}' and YukoKigenFromTax<='{0}' and YukoKigenToTax>='{0}'"
-        Dim condition_syouafudaSirfString As String = String.Format(condition_syouafuda, DateAndTime.Now().ToString("yyyyMMdd"))
+        Dim yukoKigenCondition As String = "YukoKigenFrom<='{0}' and YukoKigenTo>='{0}' and YukoKigenFromTax<='{0}' and YukoKigenToTax>='{0}'"
+        Dim yukoKigenFilter As String = String.Format(yukoKigenCondition, DateAndTime.Now().ToString("yyyyMMdd"))
 
-        Dim filterString As String = String.Format("ZeimokuKbn='{0}' and {1}", zeimokuKbn, condition_syouafudaSirfString)
+        Dim filterString As String = String.Format("ZeimokuKbn='{0}' and {1}", zeimokuKbn, yukoKigenFilter)
 
         Dim dv As New DataView(dsTeishutsuZeimokuZeijimushoInitValue.Tables(0))
         dv.RowFilter = filterString

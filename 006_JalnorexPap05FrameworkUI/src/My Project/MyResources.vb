@@ -1,7 +1,7 @@
 Namespace My.Resources
 
     ''' <summary>
-    ''' プロジェクトの画像リソース (Own/Menu/Resources.resx)
+    ''' プロジェクトの画像リソース (My Project/Resources.resx)
     ''' </summary>
     Friend Module Resources
 

@@ -581,24 +581,22 @@ Public Class JalnorexDateTimeEditor5
     End Sub
 
     Private Sub MyBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnYear.Click, btnMonth.Click, btnDay.Click
-        ' The pressed button is found through ActiveControl, not sender. Each test compares
-        ' that match against True.
-        Dim btnClicked As Boolean = True
+        ' The pressed button is found through ActiveControl, not sender.
 
 
         'ドロップダウンリスト
 
-        If btnClicked = (Me.ActiveControl Is btnYear) Then
+        If Me.ActiveControl Is btnYear Then
             ' Focus comes first because the combo's Enter handler builds its list, so the list
             ' is filled before it opens.
             Me.cmbYear.Focus()
             Me.cmbYear.DroppedDown = Not Me.cmbYear.DroppedDown
 
-        ElseIf btnClicked = (Me.ActiveControl Is btnMonth) Then
+        ElseIf Me.ActiveControl Is btnMonth Then
             Me.cmbMonth.Focus()
             Me.cmbMonth.DroppedDown = Not Me.cmbMonth.DroppedDown
 
-        ElseIf btnClicked = (Me.ActiveControl Is btnDay) Then
+        ElseIf Me.ActiveControl Is btnDay Then
             Me.cmbDay.Focus()
             Me.cmbDay.DroppedDown = Not Me.cmbDay.DroppedDown
 
@@ -609,19 +607,18 @@ Public Class JalnorexDateTimeEditor5
 
     Private Sub MyCmb_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles _
     cmbYear.Enter, cmbMonth.Enter, cmbDay.Enter
-        Dim cmbEntered As Boolean = True
 
         'ドロップダウンリストセット
 
-        If cmbEntered = (sender Is Me.cmbYear) Then
+        If sender Is Me.cmbYear Then
             ' Lists are rebuilt on every Enter because the month and day ranges depend on the
             ' current year and month.
             Call Me.SetDropDownList(EnumSetDatePart.Year)
 
-        ElseIf cmbEntered = (sender Is Me.cmbMonth) Then
+        ElseIf sender Is Me.cmbMonth Then
             Call Me.SetDropDownList(EnumSetDatePart.Month)
 
-        ElseIf cmbEntered = (sender Is Me.cmbDay) Then
+        ElseIf sender Is Me.cmbDay Then
             Call Me.SetDropDownList(EnumSetDatePart.Day)
 
 
@@ -646,16 +643,16 @@ Public Class JalnorexDateTimeEditor5
             e.Cancel = True
         Else
             Dim objValueRange As Framework.Library.DateUtil.ValueRange = Me.m_ObjDateUtil.GetChristianYearRange()
-            Dim ibool As Integer
+            Dim candidate As Integer
 
             ' Refused by default, then allowed if the typed text is how some year in range
             ' begins. For a range of 1900 to 2099, "2" and "20" pass and "3" is refused. Blank
             ' is always allowed so the box can be cleared.
             e.Cancel = True
 
-            For ibool = objValueRange.Min To objValueRange.Max
+            For candidate = objValueRange.Min To objValueRange.Max
 
-                If CStr(ibool).StartsWith(e.Result) Then
+                If CStr(candidate).StartsWith(e.Result) Then
                     e.Cancel = False
                     Exit For
                 End If
@@ -681,13 +678,13 @@ Public Class JalnorexDateTimeEditor5
             e.Cancel = True
         Else
             Dim objValueRange As Framework.Library.DateUtil.ValueRange = Me.m_ObjDateUtil.GetChristianMonthRange(Me.cmbYear.Text.NInt)
-            Dim ibool As Integer
+            Dim candidate As Integer
 
             e.Cancel = True
 
-            For ibool = objValueRange.Min To objValueRange.Max
+            For candidate = objValueRange.Min To objValueRange.Max
 
-                If ibool.ToString.StartsWith(e.Result) Then
+                If candidate.ToString.StartsWith(e.Result) Then
                     e.Cancel = False
                     Exit For
                 End If
@@ -715,13 +712,13 @@ Public Class JalnorexDateTimeEditor5
             e.Cancel = True
         Else
             Dim objValueRange As Framework.Library.DateUtil.ValueRange = Me.m_ObjDateUtil.GetChristianDayRange(Me.cmbYear.Text.NInt, Me.cmbMonth.Text.NInt)
-            Dim ibool As Integer
+            Dim candidate As Integer
 
             e.Cancel = True
 
-            For ibool = objValueRange.Min To objValueRange.Max
+            For candidate = objValueRange.Min To objValueRange.Max
 
-                If ibool.ToString.StartsWith(e.Result) Then
+                If candidate.ToString.StartsWith(e.Result) Then
                     e.Cancel = False
                     Exit For
                 End If
@@ -869,10 +866,10 @@ cmbDay.KeyExit _
         Select Case SetDatePart
             Case EnumSetDatePart.Year
                 Dim objValueRange As Framework.Library.DateUtil.ValueRange = Me.m_ObjDateUtil.GetChristianYearRange()
-                Dim ibool As Integer
+                Dim candidate As Integer
 
-                For ibool = objValueRange.Min To objValueRange.Max
-                    Me.cmbYear.Items.Add(CStr(ibool))
+                For candidate = objValueRange.Min To objValueRange.Max
+                    Me.cmbYear.Items.Add(CStr(candidate))
                 Next
 
             Case EnumSetDatePart.Month
@@ -880,10 +877,10 @@ cmbDay.KeyExit _
                 ' both year and month.
                 If Not Me.cmbYear.Text = "" Then
                     Dim objValueRange As Framework.Library.DateUtil.ValueRange = Me.m_ObjDateUtil.GetChristianMonthRange(Me.cmbYear.Text.NInt)
-                    Dim ibool As Integer
+                    Dim candidate As Integer
 
-                    For ibool = objValueRange.Min To objValueRange.Max
-                        Me.cmbMonth.Items.Add(CStr(ibool))
+                    For candidate = objValueRange.Min To objValueRange.Max
+                        Me.cmbMonth.Items.Add(CStr(candidate))
                     Next
                 End If
 
@@ -891,10 +888,10 @@ cmbDay.KeyExit _
                 If Not Me.cmbYear.Text = "" And Not Me.cmbMonth.Text = "" Then
 
                     Dim objValueRange As Framework.Library.DateUtil.ValueRange = Me.m_ObjDateUtil.GetChristianDayRange(Me.cmbYear.Text.NInt, Me.cmbMonth.Text.NInt)
-                    Dim ibool As Integer
+                    Dim candidate As Integer
 
-                    For ibool = objValueRange.Min To objValueRange.Max
-                        Me.cmbDay.Items.Add(CStr(ibool))
+                    For candidate = objValueRange.Min To objValueRange.Max
+                        Me.cmbDay.Items.Add(CStr(candidate))
                     Next
                 End If
         End Select

@@ -122,7 +122,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub frmDssTeishutsusakiSelect_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmFwkDssELtaxTeishutsusakiSelect_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' The validity filter is built once with the load date and reused by every later DataView
         ' filter.
@@ -140,7 +140,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
 
             ' The first two characters of the passed code are the prefecture code, e.g. "13101"
             ' gives "13". A code shorter than two characters counts as none.
-            Dim root29Code As String = If(ChihoKokyoCode.Length > 1, ChihoKokyoCode.Substring(0, 2), String.Empty)
+            Dim rootTodofukenCode As String = If(ChihoKokyoCode.Length > 1, ChihoKokyoCode.Substring(0, 2), String.Empty)
 
             '都道府県コンボボックスにSETする都道府県情報取得処理
             Dim todofukenCodeData As FwkCmmTodofukenCodeData = New FwkCmmTodofukenCodeLogicGW().GetData(UserContext)
@@ -153,7 +153,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
 
             '根っこの都道府県コードの初期設定
             Dim chihoKokyoRoot As String = String.Empty
-            If root29Code = String.Empty Then
+            If rootTodofukenCode = String.Empty Then
 
                 Dim komonsakiInfoDs As DataSet
                 Dim jimushoInfoDs As DataSet
@@ -161,16 +161,16 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
                 If komonsakiInfoDs.Tables(0).Rows.Count > 0 AndAlso NullReplace.NStr(komonsakiInfoDs.Tables(0).Rows(0).Item("Todofuken")).Length > 0 Then
                     Dim rows As DataRow() = todofukenCodeData.CmmTodofukenCodeDs.Tables("M_CmmTodofukenCode").Select(String.Format("TodofukenName = '{0}'", NullReplace.NStr(komonsakiInfoDs.Tables(0).Rows(0).Item("Todofuken"))))
                     If rows.Length > 0 Then
-                        root29Code = NullReplace.NStr(rows(0).Item("TodofukenCode"))
+                        rootTodofukenCode = NullReplace.NStr(rows(0).Item("TodofukenCode"))
                     End If
                 End If
-                If root29Code = String.Empty Then
+                If rootTodofukenCode = String.Empty Then
 
                     jimushoInfoDs = guideLogicGW.GetJimushoInfo(UserContext)
                     If jimushoInfoDs.Tables(0).Rows.Count > 0 AndAlso NullReplace.NStr(jimushoInfoDs.Tables(0).Rows(0).Item("Todofuken")).Length > 0 Then
                         Dim rows As DataRow() = todofukenCodeData.CmmTodofukenCodeDs.Tables("M_CmmTodofukenCode").Select(String.Format("TodofukenName = '{0}'", NullReplace.NStr(jimushoInfoDs.Tables(0).Rows(0).Item("Todofuken"))))
                         If rows.Length > 0 Then
-                            root29Code = NullReplace.NStr(rows(0).Item("TodofukenCode"))
+                            rootTodofukenCode = NullReplace.NStr(rows(0).Item("TodofukenCode"))
                         End If
                     End If
                 End If
@@ -210,8 +210,8 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
 
             '根っこ都道府県コードがあればセット
             Dim iRow As Integer = 0
-            If root29Code <> String.Empty Then
-                iRow = Me.cboTodofuken.FindStringExact(root29Code, -1, TargetMember.Value)
+            If rootTodofukenCode <> String.Empty Then
+                iRow = Me.cboTodofuken.FindStringExact(rootTodofukenCode, -1, TargetMember.Value)
 
                 ' An unknown prefecture code falls back to the first item, as does having none at
                 ' all.
@@ -389,7 +389,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub cboTeishutsusaki_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboZeimuJimusho.SelectedIndexChanged
+    Private Sub cboZeimuJimusho_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboZeimuJimusho.SelectedIndexChanged
         Try
             If Me.cboZeimuJimusho.SelectedItem Is Nothing Then
                 Me.txtZeimuJimushoCode.Text = String.Empty
@@ -566,9 +566,9 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
         If targetChihoKokyoCode <> String.Empty Then
             ' This changes RowFilter and Sort on the table's shared DefaultView. The load-time
             ' counts use their own DataView and are not affected.
-            Dim todofukenDV As DataView = teishutsuZeimokuData.Tables(0).DefaultView
-            todofukenDV.RowFilter = String.Format("ChihoKokyoCode='{0}' and ZeimokuKbn='{1}' and {2}", targetChihoKokyoCode, ZeimokuKbn, Me.yukoKigenFilter)
-            todofukenDV.Sort = "ZeimuJimushoCode"
+            Dim zeimuJimushoDV As DataView = teishutsuZeimokuData.Tables(0).DefaultView
+            zeimuJimushoDV.RowFilter = String.Format("ChihoKokyoCode='{0}' and ZeimokuKbn='{1}' and {2}", targetChihoKokyoCode, ZeimokuKbn, Me.yukoKigenFilter)
+            zeimuJimushoDV.Sort = "ZeimuJimushoCode"
 
             ' The display name depends on the tax type. Electronic payment under "102", "502" and
             ' "504" shows ORG2Name. Filing under "102" and "502" shows ToriatsukaiShichoName, and
@@ -577,7 +577,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
             Select Case ZeimokuKbn
                 Case "102", "502"
                     If Me.IsDssNofu Then
-                        For Each rowData As DataRowView In todofukenDV
+                        For Each rowData As DataRowView In zeimuJimushoDV
                             Dim param As ComboItem = New ComboItem()
                             param.Content = NullReplace.NStr(rowData.Item("ORG2Name"))
                             param.Value = NullReplace.NStr(rowData.Item("ZeimuJimushoCode"))
@@ -585,7 +585,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
                             Me.cboZeimuJimusho.Items.Add(param)
                         Next
                     Else
-                        For Each rowData As DataRowView In todofukenDV
+                        For Each rowData As DataRowView In zeimuJimushoDV
                             Dim param As ComboItem = New ComboItem()
                             param.Content = NullReplace.NStr(rowData.Item("ToriatsukaiShichoName"))
                             param.Value = NullReplace.NStr(rowData.Item("ZeimuJimushoCode"))
@@ -596,7 +596,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
 
                 Case "504"
                     If Me.IsDssNofu Then
-                        For Each rowData As DataRowView In todofukenDV
+                        For Each rowData As DataRowView In zeimuJimushoDV
                             Dim param As ComboItem = New ComboItem()
                             param.Content = NullReplace.NStr(rowData.Item("ORG2Name"))
                             param.Value = NullReplace.NStr(rowData.Item("ZeimuJimushoCode"))
@@ -604,7 +604,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
                             Me.cboZeimuJimusho.Items.Add(param)
                         Next
                     Else
-                        For Each rowData As DataRowView In todofukenDV
+                        For Each rowData As DataRowView In zeimuJimushoDV
                             Dim param As ComboItem = New ComboItem()
                             param.Content = String.Concat(NullReplace.NStr(rowData.Item("ORG2Name")), "　｜　", NullReplace.NStr(rowData.Item("ToriatsukaiShichoName")))
                             param.Value = NullReplace.NStr(rowData.Item("ZeimuJimushoCode"))
@@ -614,7 +614,7 @@ Public Class frmFwkDssELtaxTeishutsusakiSelect
                     End If
 
                 Case "513"
-                    For Each rowData As DataRowView In todofukenDV
+                    For Each rowData As DataRowView In zeimuJimushoDV
                         Dim param As ComboItem = New ComboItem()
 
                         param.Content = NullReplace.NStr(rowData.Item("ORG2Name"))

@@ -120,17 +120,15 @@ Partial Public Class MenuBase
         If Me.DesignMode = False Then
 
             Dim mFwkAccessControllerLogicGW As FwkAccessControllerLogicGW = New FwkAccessControllerLogicGW
-            Dim Pwd As frmFwkSubSystemPassword = New frmFwkSubSystemPassword
+            Dim passwordDialog As frmFwkSubSystemPassword = New frmFwkSubSystemPassword
 
             Try
 
                 'メニューバーは強制的にリターンキ無効とする
                 Me.txtMenuOder.Shortcuts.Remove(Keys.Return)
-                ' Keys.LButton, MButton and Back are 1, 4 and 8, so this value is 13 (Return) with
-                ' Shift, i.e. Shift+Enter. The designer mapped Enter and Shift+Enter to move
-                ' focus; removing both keeps focus in the box so Enter reaches
-                ' txtMenuOder_KeyDown.
-                Me.txtMenuOder.Shortcuts.Remove(Keys.LButton Or Keys.MButton Or Keys.Back Or Keys.Shift)
+                ' The designer mapped Enter and Shift+Enter to move focus; removing both keeps
+                ' focus in the box so Enter reaches txtMenuOder_KeyDown.
+                Me.txtMenuOder.Shortcuts.Remove(Keys.Return Or Keys.Shift)
 
                 Me.SetAccessController(Me)
 
@@ -157,9 +155,7 @@ Partial Public Class MenuBase
 
                             ' On Cancel, MenuIn becomes False and the rest of Load (taskbar icon,
                             ' F5 setup) is skipped; Finally still runs.
-                            Dim val As DialogResult = FormController.Instance.ShowDialog(Pwd, Me, Nothing)
-
-                            If val = DialogResult.Cancel Then
+                            If FormController.Instance.ShowDialog(passwordDialog, Me, Nothing) = DialogResult.Cancel Then
 
                                 MenuIn = False
                                 Exit Sub
@@ -207,8 +203,8 @@ Partial Public Class MenuBase
                 Logger.Instance.WriteLine(LogLevel.Fatal, ex.ToString)
             Finally
                 mFwkAccessControllerLogicGW = Nothing
-                Pwd.Dispose()
-                Pwd = Nothing
+                passwordDialog.Dispose()
+                passwordDialog = Nothing
             End Try
         End If
     End Sub
@@ -325,7 +321,7 @@ Partial Public Class MenuBase
 
             Else
                 'テキストボックスにデータがある時
-                Dim process As Boolean = ProcessExec(txtMenuOder.Text)
+                ProcessExec(txtMenuOder.Text)
             End If
         End If
 
@@ -585,20 +581,19 @@ Partial Public Class MenuBase
 
 			Dim ret As Data.AccessControllerInfoData = AccessColl.GetAccessControllerInfoData(I)
 
-			Dim BaseFunction As JalnorexMenuButton
+			Dim menuButton As JalnorexMenuButton
 			' ControlID holds the button's Name, as set in SetAccessInfoCollection.
-			BaseFunction = CType(UIUtil.FindControl(TergetControl, ret.ControlID), JalnorexMenuButton)
-			Dim ToolTip1 As New ToolTip
+			menuButton = CType(UIUtil.FindControl(TergetControl, ret.ControlID), JalnorexMenuButton)
 
 			' Each collected button is set explicitly, overriding the Enabled value from the
 			' designer.
 			If ret.Valid Then 'バリッドの場合、使用可能
 
-				CType(BaseFunction, System.Windows.Forms.Control).Enabled = True
+				menuButton.Enabled = True
 
 			Else 'エラーの場合、使用不能
 
-				CType(BaseFunction, System.Windows.Forms.Control).Enabled = False
+				menuButton.Enabled = False
 
 			End If
 
@@ -621,22 +616,22 @@ Partial Public Class MenuBase
 			If TypeOf ctrl Is JalnorexMenuButton Then
 
 				Dim PushButton As JalnorexMenuButton
-				Dim HasUserData As Data.AccessControllerInfoData
+				Dim accessInfo As Data.AccessControllerInfoData
 
 				PushButton = CType(ctrl, JalnorexMenuButton)
 
 				'ユーザー情報
 
-				HasUserData = New Data.AccessControllerInfoData
-				HasUserData.ControlID = PushButton.Name
-				HasUserData.FormID = Me.Name
-				HasUserData.FuncID = PushButton.FunctionID
-				HasUserData.IsRemoteEnabled = PushButton.IsRemoteEnabled
-				HasUserData.UseKomonsakiUser = PushButton.UseKomonsakiUser
-				HasUserData.IsCloudEnabled = PushButton.IsCloudEnabled
-				HasUserData.SubSystemID = Me.UserContext.SubSystemID
-				HasUserData.UserID = Me.UserContext.User.UserID
-				AccessColl.add(HasUserData)
+				accessInfo = New Data.AccessControllerInfoData
+				accessInfo.ControlID = PushButton.Name
+				accessInfo.FormID = Me.Name
+				accessInfo.FuncID = PushButton.FunctionID
+				accessInfo.IsRemoteEnabled = PushButton.IsRemoteEnabled
+				accessInfo.UseKomonsakiUser = PushButton.UseKomonsakiUser
+				accessInfo.IsCloudEnabled = PushButton.IsCloudEnabled
+				accessInfo.SubSystemID = Me.UserContext.SubSystemID
+				accessInfo.UserID = Me.UserContext.User.UserID
+				AccessColl.add(accessInfo)
 
 			End If
 
@@ -665,7 +660,7 @@ Partial Public Class MenuBase
 		If Me.FormID.StartsWith(nkyMenuID) Or Me.FormID = "frmZaiFwMenu" Then
 
 			' メニューを閉じるときに処理区分の最終更新時刻を更新する
-			Dim ret As Integer = mFwkKomonsakiUtilLogicGW.SetShoriKbnLastUpdateTime(Me.UserContext, Me.UserContext.Komonsaki.NaibuID, Me.UserContext.SubSystemID)
+			mFwkKomonsakiUtilLogicGW.SetShoriKbnLastUpdateTime(Me.UserContext, Me.UserContext.Komonsaki.NaibuID, Me.UserContext.SubSystemID)
 
 		End If
 
@@ -776,16 +771,16 @@ Partial Public Class MenuBase
             SubSystemColor = Color.Black
         End Try
         ' The main menu's icon is the base image and sets the bitmap size.
-        Dim FormBaseIcon As System.Drawing.Icon = FormController.Instance.MainMenu.Icon
-        Dim iconImage As Bitmap = New Bitmap(FormBaseIcon.Width, FormBaseIcon.Height)
+        Dim mainMenuIcon As System.Drawing.Icon = FormController.Instance.MainMenu.Icon
+        Dim iconImage As Bitmap = New Bitmap(mainMenuIcon.Width, mainMenuIcon.Height)
         Dim FontKNum As Font = New Font("Arial", 8, FontStyle.Bold)
         Dim FontSys As Font = New Font("MS UI Gothic", 10, FontStyle.Bold)
         Dim TextBrush As SolidBrush = New SolidBrush(Color.White)
 
         ' アイコン画像の生成
-        Using Bmp As Graphics = Graphics.FromImage(iconImage)
+        Using iconGraphics As Graphics = Graphics.FromImage(iconImage)
             ' 元画像
-            Bmp.DrawIcon(FormBaseIcon, 0, 0)
+            iconGraphics.DrawIcon(mainMenuIcon, 0, 0)
 
             ' テキスト取得
             Dim strKom As String = UserContext.Komonsaki.KomonsakiID
@@ -799,7 +794,7 @@ Partial Public Class MenuBase
             End If
 
             ' 画像にテキストを書き込み
-            Bmp.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
+            iconGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
             ' Integer assignment rounds half to even: a height of 32 gives 16, and 31 (15.5) also
             ' gives 16.
             Dim moziHeight As Integer = iconImage.Height / 2             ' アイコンの中間地点に書き込む
@@ -808,13 +803,13 @@ Partial Public Class MenuBase
             ' client number and (2, 3) for the symbol.
             For w As Integer = 0 To 2
                 For h As Integer = 0 To 2
-                    Bmp.DrawString(strKom, FontKNum, TextBrush, New PointF(w - 2, moziHeight + h))
-                    Bmp.DrawString(strSys, FontSys, TextBrush, New PointF(1 + w, 2 + h))
+                    iconGraphics.DrawString(strKom, FontKNum, TextBrush, New PointF(w - 2, moziHeight + h))
+                    iconGraphics.DrawString(strSys, FontSys, TextBrush, New PointF(1 + w, 2 + h))
                 Next
             Next
             ' The client number is red in prior-year mode and black otherwise.
-            Bmp.DrawString(strKom, FontKNum, If(UserContext.IsKanendo, New SolidBrush(Color.Red), New SolidBrush(Color.Black)), New PointF(-1, moziHeight + 1))
-            Bmp.DrawString(strSys, FontSys, New SolidBrush(SubSystemColor), New PointF(2, 3))
+            iconGraphics.DrawString(strKom, FontKNum, If(UserContext.IsKanendo, New SolidBrush(Color.Red), New SolidBrush(Color.Black)), New PointF(-1, moziHeight + 1))
+            iconGraphics.DrawString(strSys, FontSys, New SolidBrush(SubSystemColor), New PointF(2, 3))
         End Using
 
         ' アイコンへの適用

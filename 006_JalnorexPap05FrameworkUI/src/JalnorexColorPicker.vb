@@ -84,7 +84,7 @@ Public Class JalnorexColorPicker
 	''' <param name="sender"></param>
 	''' <param name="e"></param>
 	''' <remarks></remarks>
-	Private Sub JalnorexCombo_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+	Private Sub JalnorexColorPicker_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
 		' The current colors are captured before the focus colors overwrite them. Reversing
 		' the order would save the focus colors instead.
 		Me.holdForeColor = Me.Appearance.ForeColor
@@ -99,7 +99,7 @@ Public Class JalnorexColorPicker
 	''' <param name="sender"></param>
 	''' <param name="e"></param>
 	''' <remarks></remarks>
-	Private Sub JalnorexCombo_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+	Private Sub JalnorexColorPicker_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
 		Me.Appearance.ForeColor = Me.holdForeColor
 		Me.Appearance.BackColor = Me.holdBackColor
 

@@ -117,7 +117,7 @@ Public Class JalnorexDssMenu
 #Region "イベント化"
 
     ''' <summary></summary>
-    Private Sub JalnorexDssMenu2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub JalnorexDssMenu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If Me.DesignMode Then
             Return
@@ -197,7 +197,7 @@ DssForbidden:
     ''' <summary>
     ''' リサイズ時 (サイズ変更する場合を想定)
     ''' </summary>
-    Private Sub JalnorexDssMenu2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub JalnorexDssMenu_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         ' Skipped unless resizeFlg is True and the baseline has area, which keeps the rates from
         ' dividing by zero.
@@ -224,10 +224,10 @@ DssForbidden:
             Me.btnELtax.Size = newSize
 
             ' ボタン位置
-            loc = CType(Me.btnELtax.Location, Point)
+            loc = Me.btnELtax.Location
             ' Keeps the 8 pixel gap of the designer layout (8 + 128 + 8 = 144); after the 1.5
             ' example, 8 + 192 + 8 = 208. Only the eLtax button moves.
-            loc.X = CInt(Me.btnEtax.Location.X + Me.btnEtax.Size.Width + 8)
+            loc.X = Me.btnEtax.Location.X + Me.btnEtax.Size.Width + 8
             Me.btnELtax.Location = loc
 
             Me.Refresh()

@@ -225,7 +225,7 @@ Public Class JalnorexFunctionButton
             Me.m_MyToolTip.InitialDelay = 100
         End If
 
-        Me.m_MyToolTip.SetToolTip(DirectCast(Me, Control), TipText)
+        Me.m_MyToolTip.SetToolTip(Me, TipText)
 
     End Sub
 End Class

@@ -26,7 +26,7 @@ Public Class JalnorexLabel
         Set(ByVal value As Boolean)
             Me.m_JustifyFull = value
             If Me.m_JustifyFull = True Then
-                Me.DrawFilter = CType(Me, IUIElementDrawFilter)
+                Me.DrawFilter = Me
             Else
                 Me.DrawFilter = Nothing
             End If
@@ -144,16 +144,16 @@ Public Class JalnorexLabel
         Dim g As System.Drawing.Graphics = drawParams.Graphics
 
 
-        Dim myColor As Brush
+        Dim textBrush As Brush
         If Not Me.Enabled Then
             'コントロールが使用不可
-            myColor = New SolidBrush(Color.DarkGray)
+            textBrush = New SolidBrush(Color.DarkGray)
         Else
             'コントロールが使用可能
             If Me.Appearance.ForeColor.IsEmpty Then
-                myColor = New SolidBrush(MyBase.ForeColor)
+                textBrush = New SolidBrush(MyBase.ForeColor)
             Else
-                myColor = New SolidBrush(Me.Appearance.ForeColor)
+                textBrush = New SolidBrush(Me.Appearance.ForeColor)
             End If
         End If
 
@@ -184,11 +184,11 @@ Public Class JalnorexLabel
 
         For i = 0 To Me.Text.Length - 1
             spStr = Me.Text.Chars(i).ToString
-            g.DrawString(spStr, Me.Font, myColor, plusWidth, propY)
+            g.DrawString(spStr, Me.Font, textBrush, plusWidth, propY)
             plusWidth = plusWidth + spWidth + g.MeasureString(spStr, Me.Font).Width
         Next
 
-        myColor.Dispose()
+        textBrush.Dispose()
 
         Return continueDraw
 

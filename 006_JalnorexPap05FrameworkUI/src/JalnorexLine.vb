@@ -228,8 +228,7 @@ Public Class JalnorexLineDesigner
     ''' <remarks></remarks>
     Public Overrides ReadOnly Property SelectionRules() As System.Windows.Forms.Design.SelectionRules
         Get
-            Dim rules As System.Windows.Forms.Design.SelectionRules = MyBase.SelectionRules
-            Return rules
+            Return MyBase.SelectionRules
         End Get
     End Property
 

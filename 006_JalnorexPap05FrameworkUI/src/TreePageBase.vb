@@ -302,13 +302,12 @@ Public Class TreePageBase
     ''' </summary>
     ''' <param name="ErrorCol">[ErrorFieldInfoCollection]を入力します。</param>
     Protected Sub SetErrorField(ByVal ErrorCol As Data.ErrorFieldInfoCollection)
-        Dim cn As IJalnorexErrorControl
+        Dim errorControl As IJalnorexErrorControl
         Dim ed As Data.ErrorFieldInfoData
         Dim ctl As Object
-        Dim I As Integer = 0
 
         ' An empty collection runs no iterations and changes nothing.
-        For iX As Integer = I To ErrorCol.Count - 1
+        For iX As Integer = 0 To ErrorCol.Count - 1
             ed = ErrorCol.GetErrorFieldInfoData(iX)
             ctl = UIUtil.FindControl(Me, ed.ErrorField)
             ' Fields with no matching control, or whose control does not implement the error
@@ -317,8 +316,8 @@ Public Class TreePageBase
             ' GetInterface matches by name, so the cast below only runs on controls that declare
             ' this interface.
             If ctl.GetType().GetInterface("IJalnorexErrorControl") Is Nothing Then Continue For
-            cn = DirectCast(ctl, IJalnorexErrorControl)
-            cn.SetError(ed.ErrorMessageCaption, ed.ErrorMessageText)
+            errorControl = DirectCast(ctl, IJalnorexErrorControl)
+            errorControl.SetError(ed.ErrorMessageCaption, ed.ErrorMessageText)
         Next iX
     End Sub
 
@@ -327,20 +326,20 @@ Public Class TreePageBase
     ''' </summary>
     ''' <param name="HParent">親コントロール</param>
     Protected Sub ClearErrorField(ByVal HParent As System.Windows.Forms.Control)
-        Dim cn As IJalnorexErrorControl
+        Dim errorControl As IJalnorexErrorControl
         ' Walks the whole control tree under HParent. Only controls currently in error are
         ' cleared; the rest are left untouched.
-        For Each hIndex As System.Windows.Forms.Control In HParent.Controls
-            If hIndex.GetType().GetInterface("IJalnorexErrorControl") IsNot Nothing Then
-                cn = DirectCast(hIndex, IJalnorexErrorControl)
-                If cn.IsError Then
-                    cn.ClearError()
+        For Each childControl As System.Windows.Forms.Control In HParent.Controls
+            If childControl.GetType().GetInterface("IJalnorexErrorControl") IsNot Nothing Then
+                errorControl = DirectCast(childControl, IJalnorexErrorControl)
+                If errorControl.IsError Then
+                    errorControl.ClearError()
                 End If
             End If
             ' Recursion also descends into error controls that have children, so nested error
             ' controls are cleared too.
-            If hIndex.HasChildren = True Then
-                ClearErrorField(hIndex)
+            If childControl.HasChildren = True Then
+                ClearErrorField(childControl)
             End If
         Next
     End Sub

@@ -893,7 +893,7 @@ Partial Public Class JalnorexGuide2
     End Sub
 
     Public Function GetGuideViewData() As System.Data.DataSet
-        Dim GuideData As System.Data.DataSet = New System.Data.DataSet()
+        Dim GuideData As System.Data.DataSet
         ' Requires ParentForm to be set, because its user context is passed to the data call.
         Dim UserContext As UserContextData = m_ParentForm.UserContext
         Dim GuideLogicGW As FwkGuideLogicGW = New FwkGuideLogicGW()

@@ -588,7 +588,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
     <System.ComponentModel.Description("入力ガイド表示データセットの、絞込み条件に対応する名称列のインデックスを取得 または設定します。")> _
-  <System.ComponentModel.DefaultValue(CInt(-1))> _
+  <System.ComponentModel.DefaultValue(-1)> _
     Public Property DataIndexNarrowName() As Integer
         Get
             Return m_DataIndexNarrowName
@@ -605,7 +605,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <returns></returns>
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
-    <System.ComponentModel.DefaultValue(CInt(-1))> _
+    <System.ComponentModel.DefaultValue(-1)> _
     <System.ComponentModel.Description("入力ガイド表示データセットの、絞込み条件に対応するコード列のインデックスを取得 または設定します。")> _
     Public Property DataIndexNarrowCode() As Integer
         Get
@@ -1199,9 +1199,9 @@ Partial Public Class JalnorexGuide2ELtax
         ' Evaluates to 0 only when a guide form exists, is visible, and the text box is the
         ' active target; any nonzero result converts to True and exits. The ternary If with
         ' AndAlso keeps Visible from being read when m_GuideForm is Nothing.
-        Dim chkError = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
+        Dim skipEvent = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
                                               If(Not IsExcuteTargetEvent(Me.m_TargetControl), 1, 0)
-        If chkError Then
+        If skipEvent Then
             Exit Sub
         End If
         ' Keeps the popup's selection in step with what is typed, while the popup is open.
@@ -1213,9 +1213,9 @@ Partial Public Class JalnorexGuide2ELtax
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub m_TargetControl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles m_TargetControl.KeyDown
-        Dim chkError = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
+        Dim skipEvent = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
                                      If(Not IsExcuteTargetEvent(Me.m_TargetControl), 1, 0)
-        If chkError Then
+        If skipEvent Then
             Exit Sub
         End If
 
@@ -1231,9 +1231,9 @@ Partial Public Class JalnorexGuide2ELtax
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub m_TargetWorkSheet_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.CellNotifyEventArgs) Handles m_TargetWorkSheet.CellNotify
-        Dim chkError = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
+        Dim skipEvent = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
                                         If(Not IsExcuteTargetEvent(Me.m_TargetWorkSheet), 1, 0)
-        If chkError Then
+        If skipEvent Then
             Exit Sub
         End If
 
@@ -1269,9 +1269,9 @@ Partial Public Class JalnorexGuide2ELtax
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub m_TargetMRowSheet_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) Handles m_TargetMRowSheet.CellNotify
-        Dim chkError = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
+        Dim skipEvent = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
                                                           If(Not IsExcuteTargetEvent(Me.m_TargetMRowSheet), 1, 0)
-        If chkError Then
+        If skipEvent Then
             Exit Sub
         End If
 
@@ -1287,9 +1287,9 @@ Partial Public Class JalnorexGuide2ELtax
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub m_TargetMRowSheet_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles m_TargetMRowSheet.KeyDown
-        Dim chkError = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
+        Dim skipEvent = If(Not (Me.m_GuideForm Is Nothing) AndAlso Me.m_GuideForm.Visible, 0, 1) Or _
                                                       If(Not IsExcuteTargetEvent(Me.m_TargetMRowSheet), 1, 0)
-        If chkError Then
+        If skipEvent Then
             Exit Sub
         End If
 
@@ -1388,7 +1388,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <returns>ガイドデータ</returns>
     ''' <remarks></remarks>
     Public Function GetGuideViewData() As DataSet
-        Dim GuideData As New DataSet
+        Dim GuideData As DataSet
         'サーバとの接続処理記述
 
 

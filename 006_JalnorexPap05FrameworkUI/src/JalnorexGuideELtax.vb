@@ -1146,11 +1146,11 @@ Public Class JalnorexGuideELtax
             ' TargetWorkSheetPosition. It is in sheet client coordinates until converted below.
             m_TargetRect = m_TargetWorkSheet.PositionToRectangle( _
                                         m_TargetWorkSheet.ActivePosition)
-            m_TargetRect = CType(m_TargetWorkSheet, System.Windows.Forms.Control).RectangleToScreen(m_TargetRect)
+            m_TargetRect = m_TargetWorkSheet.RectangleToScreen(m_TargetRect)
         ElseIf Not m_TargetMRowSheet Is Nothing Then
             m_TargetRect = m_TargetMRowSheet.PositionToRectangle( _
                                        m_TargetMRowSheet.ActivePosition)
-            m_TargetRect = CType(m_TargetMRowSheet, System.Windows.Forms.Control).RectangleToScreen(m_TargetRect)
+            m_TargetRect = m_TargetMRowSheet.RectangleToScreen(m_TargetRect)
         Else
             ' With no target of any kind, no guide is created and m_TargetRect keeps its previous
             ' value.
@@ -1218,7 +1218,7 @@ Public Class JalnorexGuideELtax
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetGuideViewData() As GuideResultData
-        Dim dts As New GuideResultData
+        Dim dts As GuideResultData
         ' ParentForm must be set, because its UserContext is passed to the service.
         Dim usrcxt As UserContextData = Me.ParentForm.UserContext
         Dim gdlogic As New Jalnorex.Pap05.Framework.UI.ServiceGateway.FwkGuideLogicGW
@@ -1234,12 +1234,9 @@ Public Class JalnorexGuideELtax
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub m_GuideForm_OkClose(ByVal GuideData As JalnorexGuideELtax.GuideRowData) Handles m_GuideForm.OkClose
-        Dim tmpGuideData As JalnorexGuideELtax.GuideRowData
-
         ' Set before DeleteGuide, so that a Closed event from the disposed form does not raise
         ' GuideClose a second time.
         m_CloseRaised = True
-        tmpGuideData = GuideData
 
         Dim isHighlighted As Boolean
         ' Choosing the add-guide entry always reports True, whatever the grid's highlight state.
@@ -1250,7 +1247,7 @@ Public Class JalnorexGuideELtax
         End If
 
         DeleteGuide()
-        RaiseEvent GuideClose(tmpGuideData, isHighlighted)
+        RaiseEvent GuideClose(GuideData, isHighlighted)
     End Sub
 
     ''' <summary>

@@ -298,7 +298,6 @@ Public Class JalnorexGuideFormELtax
     ''' <remarks></remarks>
     Private Function GetGuideRectangle(ByVal Position As JalnorexGuideELtax.GuidePos) As Rectangle
         Dim TargetRect As Rectangle     'ガイドの親コントロールのサイズデータ
-        Dim RetRect As Rectangle        'リターン用データ
         Dim RetPoint As Point           'データ計算用
 
         'ターゲットのRectangleデータ作成
@@ -345,8 +344,7 @@ Public Class JalnorexGuideFormELtax
 
         End Select
 
-        RetRect = New Rectangle(RetPoint, Me.Size)
-        Return RetRect
+        Return New Rectangle(RetPoint, Me.Size)
     End Function
 
     ''' <summary>
@@ -386,7 +384,7 @@ Public Class JalnorexGuideFormELtax
     ''' <remarks></remarks>
     Private Sub GetViewTable()
         'ViewTableの取得
-        Dim ViewData As New Data.GuideResultData
+        Dim ViewData As Data.GuideResultData
         Dim UserData As Data.UserContextData = GetUserContext()
         Dim GuideSvc As FwkGuideLogicGW
 
@@ -442,14 +440,14 @@ Public Class JalnorexGuideFormELtax
         'ヘッダーの設定
         With GuideTemplate
             .ColumnHeaders.Merge(New TRange(0, 0, 0, 0))
-            .ColumnHeaders.Item(0, 0).Caption = ""
-            .ColumnHeaders.Item(1, 0).Caption = ""
-            .ColumnHeaders.Item(2, 0).Caption = "コード"
-            .ColumnHeaders.Item(3, 0).Caption = "名称"
+            .ColumnHeaders.Item(ConstNarrowNameColumnIndex, 0).Caption = ""
+            .ColumnHeaders.Item(ConstNarrowCodeColumnIndex, 0).Caption = ""
+            .ColumnHeaders.Item(ConstCodeColumnIndex, 0).Caption = "コード"
+            .ColumnHeaders.Item(ConstNameColumnIndex, 0).Caption = "名称"
 
-            .ColumnHeaders.Item(1, 0).Caption = ""
-            .ColumnHeaders.Item(2, 0).Caption = "コード"
-            .ColumnHeaders.Item(3, 0).Caption = "名称"
+            .ColumnHeaders.Item(ConstNarrowCodeColumnIndex, 0).Caption = ""
+            .ColumnHeaders.Item(ConstCodeColumnIndex, 0).Caption = "コード"
+            .ColumnHeaders.Item(ConstNameColumnIndex, 0).Caption = "名称"
 
             .ColumnHeaders.BackColor = Me.BackColor
 
@@ -457,18 +455,18 @@ Public Class JalnorexGuideFormELtax
 
             'セルテンプレートの設定
             .Cells.Merge(New TRange(0, 0, 0, 0))
-            .Cells.Item(0, 0).DataField = ConstNarrowNameColumnName
-            .Cells.Item(1, 0).DataField = ConstNarrowCodeColumnName
-            .Cells.Item(2, 0).DataField = ConstCodeColumnName
-            .Cells.Item(3, 0).DataField = ConstNameColumnName
+            .Cells.Item(ConstNarrowNameColumnIndex, 0).DataField = ConstNarrowNameColumnName
+            .Cells.Item(ConstNarrowCodeColumnIndex, 0).DataField = ConstNarrowCodeColumnName
+            .Cells.Item(ConstCodeColumnIndex, 0).DataField = ConstCodeColumnName
+            .Cells.Item(ConstNameColumnIndex, 0).DataField = ConstNameColumnName
 
             '不具合No.3615
             '幅の設定
-            .Cells.SetColumnWidth(0, 0)
-            .Cells.SetColumnWidth(1, 0)
+            .Cells.SetColumnWidth(ConstNarrowNameColumnIndex, 0)
+            .Cells.SetColumnWidth(ConstNarrowCodeColumnIndex, 0)
 
-            .Cells.SetColumnWidth(2, m_GuideComponent.GridCodeWidth)
-            .Cells.SetColumnWidth(3, m_GuideComponent.GridNameWidth)
+            .Cells.SetColumnWidth(ConstCodeColumnIndex, m_GuideComponent.GridCodeWidth)
+            .Cells.SetColumnWidth(ConstNameColumnIndex, m_GuideComponent.GridNameWidth)
 
         End With 'GuideTemplate
 
@@ -512,7 +510,7 @@ Public Class JalnorexGuideFormELtax
         Else
             ' After filtering, the combo shows the NarrowName of the first row. It is cleared when
             ' there is no filter text or no rows remain.
-            cmbNarrow.Text = dgdGuide.GetMRow(0)(0, 0).Text
+            cmbNarrow.Text = dgdGuide.GetMRow(0)(ConstNarrowNameColumnIndex, 0).Text
         End If
 
 
@@ -546,7 +544,6 @@ Public Class JalnorexGuideFormELtax
     ''' <returns>該当件数を返します。</returns>
     ''' <remarks></remarks>
     Private Function NarrowTableByNarrowCode() As Integer
-        Dim NarrowText As String
 
         If Not m_GuideComponent.IsNarrow Then
             Return 0
@@ -554,8 +551,7 @@ Public Class JalnorexGuideFormELtax
 
         ' Quotes are doubled for the filter expression, so A'B becomes NarrowCode Like 'A''B*', a
         ' prefix match.
-        NarrowText = "NarrowCode Like '" & Replace(m_NarrowText, "'", "''") & "*'"
-        m_NarrowTable.RowFilter = NarrowText
+        m_NarrowTable.RowFilter = "NarrowCode Like '" & Replace(m_NarrowText, "'", "''") & "*'"
         Return m_NarrowTable.Count
 
     End Function
@@ -566,13 +562,11 @@ Public Class JalnorexGuideFormELtax
     ''' <returns>該当件数を返します。</returns>
     ''' <remarks></remarks>
     Private Function NarrowTableByName() As Integer
-        Dim NarrowText As String
         If Not m_GuideComponent.IsNarrow Then
             Return 0
         End If
 
-        NarrowText = "NarrowName Like '" & Replace(m_NarrowText, "'", "''") & "*'"
-        m_NarrowTable.RowFilter = NarrowText
+        m_NarrowTable.RowFilter = "NarrowName Like '" & Replace(m_NarrowText, "'", "''") & "*'"
         Return m_NarrowTable.Count
     End Function
 
@@ -629,14 +623,14 @@ Public Class JalnorexGuideFormELtax
 
         'テーブルループ
         For RowIndex = 0 To dgdGuide.MaxMRows - 1
-            CurrentText = dgdGuide.GetMRow(RowIndex)(2, 0).Text
+            CurrentText = dgdGuide.GetMRow(RowIndex)(ConstCodeColumnIndex, 0).Text
             ' This is a prefix match. For example, the key 12 matches 123 but not 1, and the
             ' length check stops a longer key from being compared.
             If KeyText.Length <= CurrentText.Length Then
 
                 If KeyText = Microsoft.VisualBasic.Left(CurrentText, KeyText.Length) Then
                     '発見
-                    Return New MPosition(RowIndex, 3, 0)
+                    Return New MPosition(RowIndex, ConstNameColumnIndex, 0)
                 End If
 
             End If
@@ -662,12 +656,12 @@ Public Class JalnorexGuideFormELtax
 
         'テーブルループ
         For RowIndex = 0 To dgdGuide.MaxMRows - 1
-            CurrentText = dgdGuide.GetMRow(RowIndex)(3, 0).Text
+            CurrentText = dgdGuide.GetMRow(RowIndex)(ConstNameColumnIndex, 0).Text
             If KeyText.Length <= CurrentText.Length Then
 
                 If KeyText = Microsoft.VisualBasic.Left(CurrentText, KeyText.Length) Then
                     '発見
-                    Return New MPosition(RowIndex, 3, 0)
+                    Return New MPosition(RowIndex, ConstNameColumnIndex, 0)
                 End If
 
             End If
@@ -807,7 +801,7 @@ Public Class JalnorexGuideFormELtax
             If dgdGuide.MaxMRows > 0 Then
                 ' The new row is last in the view only if it passes the current RowFilter. The
                 ' active cell moves to the name column of the last row.
-                dgdGuide.ActivePosition = New MPosition(dgdGuide.MaxMRows - 1, 3, 0)
+                dgdGuide.ActivePosition = New MPosition(dgdGuide.MaxMRows - 1, ConstNameColumnIndex, 0)
             End If
 
         End If
@@ -904,8 +898,8 @@ Public Class JalnorexGuideFormELtax
 
         ' Widths are stored on the component, and the next guide's SetGuideTemplate reads them
         ' back.
-        m_GuideComponent.GridCodeWidth = dgdGuide.GetColumnWidth(2)
-        m_GuideComponent.GridNameWidth = dgdGuide.GetColumnWidth(3)
+        m_GuideComponent.GridCodeWidth = dgdGuide.GetColumnWidth(ConstCodeColumnIndex)
+        m_GuideComponent.GridNameWidth = dgdGuide.GetColumnWidth(ConstNameColumnIndex)
 
     End Sub
 

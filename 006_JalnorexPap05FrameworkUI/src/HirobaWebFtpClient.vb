@@ -687,8 +687,7 @@ Public Function DownLoad(ByVal dir As String, ByVal ftpFileName As String, ByVal
 End Function
 
 Private Function GetResultCode(ByVal code As FtpResultCode) As Integer
-	Dim result As Integer = CInt(code)
-	Return result
+	Return CInt(code)
 End Function
 
 ''' <summary>

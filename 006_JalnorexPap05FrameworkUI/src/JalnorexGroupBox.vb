@@ -140,9 +140,8 @@ Public Class JalnorexGroupBox
 
     Protected Overrides Sub OnCreateControl()
         '見出しの前景色文字が指定されていない場合には、青に指定する
-        Dim foreColor As Color = Me.HeaderAppearance.ForeColor
         ' An empty color means none was set, so a designer-set header color is kept.
-        If foreColor.IsEmpty Then
+        If Me.HeaderAppearance.ForeColor.IsEmpty Then
             ' 指定がない場合ここにくる
             Me.HeaderAppearance.ForeColor = Color.Blue
         End If

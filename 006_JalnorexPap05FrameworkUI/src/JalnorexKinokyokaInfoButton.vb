@@ -271,8 +271,8 @@ Private HirobaData As Framework.Data.HirobaLoginData
             '■運用基盤
             If Me.m_InfoKbn = "1" Then
                 Try
-                    Dim FwkHirobaLogicGW = New Framework.UI.ServiceGateway.FwkHirobaLogicGW
-                    HirobaData = FwkHirobaLogicGW.GetLoginSetting(Usercontext, Usercontext.User.UserID)
+                    Dim hirobaGW = New Framework.UI.ServiceGateway.FwkHirobaLogicGW
+                    HirobaData = hirobaGW.GetLoginSetting(Usercontext, Usercontext.User.UserID)
                     Dim HirobaUserID As String = NullReplace.NStr(HirobaData.HirobaUserID)
                     Dim HirobaPassword As String = NullReplace.NStr(HirobaData.HirobaPassword)
 

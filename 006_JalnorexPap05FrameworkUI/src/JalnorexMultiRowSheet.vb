@@ -700,9 +700,9 @@ Public Class JalnorexMultiRowSheet
         If SetZeroFlg Then
             Dim MyEditor As NumberEditor
             MyEditor = CType(ActiveCell.Editor, NumberEditor)
-            Dim NumFormat As String = MyEditor.DisplayFormat.Zero
+            Dim zeroText As String = MyEditor.DisplayFormat.Zero
             Try
-                MyEditor.SelectedText = NumFormat
+                MyEditor.SelectedText = zeroText
             Catch ex As Exception
                 ' A zero display text that the editor's format rejects is rethrown as
                 ' Pap05InvalidOperationException with the original as the inner exception.

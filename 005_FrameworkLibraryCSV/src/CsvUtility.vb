@@ -198,7 +198,7 @@ Public Class CsvUtility
                     aryLine = colLine.Split(CChar(format.Delimiter))
 
                     '項目の値数分
-                    For rcount = 0 To CType(aryLine.Length - 1, Integer)
+                    For rcount = 0 To aryLine.Length - 1
                         ' Example: "a,b",c splits into "a, b" and c, and these are rejoined
                         ' into the two fields a,b and c.
                         If isEnclosed = False Then '文字で囲まれていない場合
@@ -291,7 +291,7 @@ Public Class CsvUtility
             End If
         End Try
 
-        Dim lineCount As Integer
+        Dim columnCount As Integer
 
         '行カウントの初期化
         rowCount = 0
@@ -321,24 +321,24 @@ Public Class CsvUtility
                                 rowData = CType(lstReturn(rline), String())
 
                                 '新規行にひとレコード分をセット
-                                If lineCount = 0 Then
+                                If columnCount = 0 Then
                                     ' The first record in range fixes the column count.
                                     ' Columns.Add() with no arguments creates string columns
                                     ' named Column1, Column2 and so on.
-                                    lineCount = rowData.Length
+                                    columnCount = rowData.Length
                                     Const idxOffset As Integer = 1
-                                    For idx As Integer = idxOffset To lineCount
+                                    For idx As Integer = idxOffset To columnCount
                                         .Columns.Add()
                                     Next
                                 End If
                                 ' Short rows are padded with empty strings and long rows are
-                                ' cut to lineCount. Both cases are only warnings.
-                                If rowData.Length < lineCount Then
+                                ' cut to columnCount. Both cases are only warnings.
+                                If rowData.Length < columnCount Then
                                     result.SetErr(ErrInfo.ErrKbn.WRN, "カラム数が足りません", rowCount, 0)
-                                ElseIf rowData.Length > lineCount Then
+                                ElseIf rowData.Length > columnCount Then
                                     result.SetErr(ErrInfo.ErrKbn.WRN, "カラム数が多いです", rowCount, 0)
                                 End If
-                                For idx As Integer = 0 To lineCount - 1
+                                For idx As Integer = 0 To columnCount - 1
                                     If idx < rowData.Length Then
                                         row.Item(idx) = rowData(idx)
                                     Else
@@ -544,12 +544,12 @@ Public Class CsvUtility
                     aryLine = colLine.Split(CChar(format.Delimiter))
 
                     '項目の値数分
-                    For rcount = 0 To CType(aryLine.Length - 1, Integer)
+                    For rcount = 0 To aryLine.Length - 1
                         If isEnclosed = False Then '文字で囲まれていない場合
                             If aryLine(rcount).StartsWith(format.Enclosing) Then
                                 '文字に囲まれたデータ。囲い文字はじめがあり、一つであった場合じゃない
                                 If aryLine(rcount).Length > 1 AndAlso aryLine(rcount).EndsWith(format.Enclosing) Then
-                                    Dim repeat As Boolean
+                                    Dim isClosed As Boolean
                                     ' Counts the trailing enclosing characters to tell a
                                     ' closing one from doubled ones. "a" leaves 1, which is
                                     ' odd, so the value is closed. "a"" leaves 2, which is
@@ -562,19 +562,19 @@ Public Class CsvUtility
                                     ' value, while """ (3) stays open.
                                     If frontCutLength = 0 Then
                                         If backCutLength Mod 2 = 0 Then
-                                            repeat = True
+                                            isClosed = True
                                         Else
-                                            repeat = False
+                                            isClosed = False
                                         End If
                                     Else
                                         If backCutLength Mod 2 = 1 Then
-                                            repeat = True
+                                            isClosed = True
                                         Else
-                                            repeat = False
+                                            isClosed = False
                                         End If
                                     End If
 
-                                    If repeat Then
+                                    If isClosed Then
                                         '前回分値がつながっていない場合、.item(次の項目へ
                                         isEnclosed = False
                                         item = aryLine(rcount)            '１つ前の値を追加
@@ -681,7 +681,7 @@ Public Class CsvUtility
             End If
         End Try
 
-        Dim lineLength As Integer
+        Dim columnCount As Integer
 
         Dim rline As Integer
 
@@ -697,10 +697,10 @@ Public Class CsvUtility
 
             ' Columns are fixed before any row is copied, so an empty file gives a table with
             ' no columns and no rows.
-            lineLength = rowData.Length
+            columnCount = rowData.Length
 
             Const idxOffset As Integer = 1
-            For idx As Integer = idxOffset To lineLength
+            For idx As Integer = idxOffset To columnCount
                 result.CsvData.Columns.Add()
             Next
         End If
@@ -725,19 +725,19 @@ Public Class CsvUtility
                                 rowData = CType(lstReturn(rline), String())
 
                                 '新規行にひとレコード分をセット
-                                If rowData.Length < lineLength Then
+                                If rowData.Length < columnCount Then
                                     ' Short rows are padded with empty strings either way, but
                                     ' a warning is given only when the column count came from
                                     ' StartRow.
                                     If isFittingFirstLine = False Then
                                         result.SetErr(ErrInfo.ErrKbn.WRN, "カラム数が足りません", rowCount, 0)
                                     End If
-                                ElseIf rowData.Length > lineLength Then
+                                ElseIf rowData.Length > columnCount Then
                                     ' Longer rows are always warned about and cut to
-                                    ' lineLength.
+                                    ' columnCount.
                                     result.SetErr(ErrInfo.ErrKbn.WRN, "カラム数が多いです", rowCount, 0)
                                 End If
-                                For idx As Integer = 0 To lineLength - 1
+                                For idx As Integer = 0 To columnCount - 1
                                     If idx < rowData.Length Then
                                         row.Item(idx) = rowData(idx)
                                     Else

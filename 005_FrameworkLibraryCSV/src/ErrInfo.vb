@@ -298,16 +298,16 @@ Public Class ErrInfoCollection
 
         Private list As ErrInfoCollection
 
-        Private count As Integer
+        Private position As Integer
 
         ''' <summary>
         '''   現在の場所の要素を取得する
         ''' </summary>
         Public ReadOnly Property Current() As Object Implements System.Collections.IEnumerator.Current
             Get
-                ' Before the first MoveNext or after the last one, count is out of range and
+                ' Before the first MoveNext or after the last one, position is out of range and
                 ' ArrayList throws ArgumentOutOfRangeException.
-                Return Me.list.m_ErrInfos.Item(Me.count)
+                Return Me.list.m_ErrInfos.Item(Me.position)
             End Get
         End Property
 
@@ -320,8 +320,8 @@ Public Class ErrInfoCollection
         Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
             ' Starting from -1, the first call moves to index 0. Once past the end, every
             ' further call returns False.
-            Me.count = Me.count + 1
-            If (Me.count >= Me.list.m_ErrInfos.Count) Then
+            Me.position = Me.position + 1
+            If (Me.position >= Me.list.m_ErrInfos.Count) Then
                 Return False
             End If
             Return True
@@ -332,7 +332,7 @@ Public Class ErrInfoCollection
         ''' </summary>
         Public Sub Reset() Implements System.Collections.IEnumerator.Reset
             ' -1 is the position before the first element.
-            Me.count = -1
+            Me.position = -1
         End Sub
 
     End Class

@@ -246,17 +246,17 @@ Public Class frmTechnicalSupport
                     Dim EStr As String = myException.ToString
                     Dim result As New Jalnorex.Pap05.Framework.Library.Strings.MidB2Result
                     Dim PrintStr As String
-                    Dim Sum As Integer
+                    Dim lineNo As Integer
                     result.NextByte = 1
 
-                    ' Each pass builds one error-log page of at most 67 chunks (Sum runs from 1 to
+                    ' Each pass builds one error-log page of at most 67 chunks (lineNo runs from 1 to
                     ' 67), joined with line breaks, and hands it to ErrorLogEdit. A long exception
                     ' text yields several pages.
                     Do
 
 
                         PrintStr = ""
-                        Sum = 1
+                        lineNo = 1
 
                         Do
                             ' This catches a text that ends partway through a page, so the last
@@ -268,8 +268,8 @@ Public Class frmTechnicalSupport
                             ' when it sets NextByte to -1, so the whole exception text is printed.
                             result = MidB2(EStr, result.NextByte, 98)
                             PrintStr &= result.Value & vbCrLf
-                            Sum += 1
-                        Loop While Sum <= 67
+                            lineNo += 1
+                        Loop While lineNo <= 67
 
                         Errorrow("ErrorLog") = PrintStr
                         '事務所名インプット

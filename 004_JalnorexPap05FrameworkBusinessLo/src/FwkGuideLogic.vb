@@ -22,11 +22,11 @@ Public Class FwkGuideLogic
     Public Function GetTeishutsuZeimokuZeijimushoAll(ByVal userContext As UserContextData) As DataSet
 
         Dim dac As New GuideDac
-        Dim dsJigyoshoInfo As DataSet
+        Dim dsTeishutsuZeimokuZeijimusho As DataSet
 
-        dsJigyoshoInfo = dac.GetTeishutsuZeimokuZeijimushoAll(userContext.JimushoID, "", "", "", "")
+        dsTeishutsuZeimokuZeijimusho = dac.GetTeishutsuZeimokuZeijimushoAll(userContext.JimushoID, "", "", "", "")
 
-        Return dsJigyoshoInfo
+        Return dsTeishutsuZeimokuZeijimusho
 
     End Function
     Public Function GetEltaxChihoKokyoInfo(ByVal userContext As UserContextData) As DataSet

@@ -11,7 +11,7 @@ Public Class FwkHelpLogic
 
         Assert(HelpID IsNot Nothing, "HelpID は必須です。")
 
-        Dim helpInfo As New HelpData
+        Dim helpInfo As HelpData
         Dim dac As New HelpDac
 
         helpInfo = dac.GetHelpData(UserContext, HelpID, ControlID)

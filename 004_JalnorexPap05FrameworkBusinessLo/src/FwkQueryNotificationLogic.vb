@@ -15,7 +15,7 @@ Public Class FwkQueryNotificationLogic
     Private m_IsNoConnect As Boolean
     Private m_JimushoIDList As String
     Private m_NaibuIDList As String
-    Private m_Instance As Object
+    Private m_CallbackTarget As Object
     Private m_MethodName As String
     Private m_Dependency As SqlDependency
 
@@ -28,7 +28,7 @@ Public Class FwkQueryNotificationLogic
     End Function
 
     Public Sub SqlDependencyRestart(ByVal usercontext As UserContextData, ByVal instanceObject As Object, ByVal methodName As String)
-        m_Instance = instanceObject
+        m_CallbackTarget = instanceObject
         m_MethodName = methodName
         Register()
     End Sub
@@ -73,7 +73,7 @@ Public Class FwkQueryNotificationLogic
     ''' 条件と通知先がそろっていて、ブローカーが使えれば監視を (再) 登録する
     ''' </summary>
     Private Sub Register()
-        If m_IsNoConnect OrElse m_Instance Is Nothing OrElse String.IsNullOrEmpty(m_JimushoIDList) Then Return
+        If m_IsNoConnect OrElse m_CallbackTarget Is Nothing OrElse String.IsNullOrEmpty(m_JimushoIDList) Then Return
         If Not IsEnabled(Nothing) Then Return
         m_Dependency = m_Dac.RegisterDependency(m_JimushoIDList, m_NaibuIDList, AddressOf OnChange, 0)
     End Sub
@@ -85,7 +85,7 @@ Public Class FwkQueryNotificationLogic
     Private Sub OnChange(ByVal sender As Object, ByVal e As SqlNotificationEventArgs)
         If sender IsNot m_Dependency OrElse e.Type <> SqlNotificationType.Change Then Return
         Register()
-        Dim mi As Reflection.MethodInfo = m_Instance.GetType().GetMethod(m_MethodName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
+        Dim mi As Reflection.MethodInfo = m_CallbackTarget.GetType().GetMethod(m_MethodName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
         Dim args As New List(Of Object)
         For Each p As Reflection.ParameterInfo In mi.GetParameters()
             If p.ParameterType Is GetType(Object) Then
@@ -96,7 +96,7 @@ Public Class FwkQueryNotificationLogic
                 args.Add(Activator.CreateInstance(p.ParameterType))
             End If
         Next
-        mi.Invoke(m_Instance, args.ToArray())
+        mi.Invoke(m_CallbackTarget, args.ToArray())
     End Sub
 
 End Class

@@ -15,7 +15,7 @@ namespace BFupProLib {
     /// which advises a sink helper on the component's connection point.
     /// </summary>
     [System.Runtime.InteropServices.ComEventInterface(typeof(_IBFileUpEvents), typeof(_IBFileUpEvents_EventProvider))]
-    [System.Runtime.InteropServices.TypeLibType(((short)(16)))]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FHidden)]
     [System.Runtime.InteropServices.ComVisible(false)]
     public interface _IBFileUpEvents_Event {
 

@@ -98,10 +98,10 @@ namespace BFupProLib {
     }
 
     [System.Runtime.InteropServices.ComImport()]
-    [System.Runtime.InteropServices.TypeLibType(((short)(2)))]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
     [System.Runtime.InteropServices.ComSourceInterfaces("BFupProLib._IBFileUpEvents\0\0")]
     [System.Runtime.InteropServices.Guid("86528E0B-203E-484B-93A2-CA3C98C00FD1")]
-    [System.Runtime.InteropServices.ClassInterface(((short)(0)))]
+    [System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)]
     public class BFupProClass : BFupProLib.IBFileUp, BFupProLib.BFupPro, _IBFileUpEvents_Event {
 
         /// <summary>
@@ -237,12 +237,12 @@ namespace BFupProLib {
     }
 
     /// <summary>
-    /// The dual interface behind BFupProClass. The flag value 4160 combines dual and dispatchable,
+    /// The dual interface behind BFupProClass. The flags combine dual and dispatchable,
     /// so members can be called through vtable or IDispatch; member order and DispIds must stay
     /// aligned with the native type library.
     /// </summary>
     [System.Runtime.InteropServices.ComImport()]
-    [System.Runtime.InteropServices.TypeLibType(((short)(4160)))]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDual | System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
     [System.Runtime.InteropServices.Guid("77B0FC99-C52F-4687-B716-8E4829FD5535")]
     public interface IBFileUp {
 
@@ -348,12 +348,12 @@ namespace BFupProLib {
     }
 
     /// <summary>
-    /// Outgoing event interface. InterfaceType 2 makes it dispatch only, so the component calls
+    /// Outgoing event interface. InterfaceIsIDispatch makes it dispatch only, so the component calls
     /// these members by DispId 1 to 7 and the method order here does not affect routing.
     /// </summary>
     [System.Runtime.InteropServices.ComImport()]
-    [System.Runtime.InteropServices.TypeLibType(((short)(4096)))]
-    [System.Runtime.InteropServices.InterfaceType(((short)(2)))]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
     [System.Runtime.InteropServices.Guid("FEE5B339-C811-4A1E-9CC4-BD2DDD1F3DEA")]
     public interface _IBFileUpEvents {
 

@@ -30,29 +30,13 @@ namespace BFupProLib {
         /// </summary>
         private void Init() {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pICP = null;
-            // The event interface id, given as raw bytes. It must match the id the component's
-            // connection point is registered under, or the lookup fails.
-            System.Guid tmp = new System.Guid(new byte[] {
-                        57,
-                        179,
-                        229,
-                        254,
-                        17,
-                        200,
-                        30,
-                        74,
-                        156,
-                        196,
-                        189,
-                        45,
-                        221,
-                        31,
-                        61,
-                        234});
+            // The event interface's id. It must match the id the component's connection point is
+            // registered under, or the lookup fails.
+            System.Guid eventsIid = typeof(_IBFileUpEvents).GUID;
             // Runs on the first subscription rather than in the constructor, so a provider nobody
             // subscribes to never touches the connection point.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(pICP));
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsIid, out pICP);
+            this.m_ConnectionPoint = pICP;
             // A fresh list on every Init, because the last remove nulls it together with the
             // connection point.
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();

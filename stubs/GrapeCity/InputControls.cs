@@ -8,7 +8,7 @@ using System.Windows.Forms;
 
 namespace GrapeCity.Win.Input
 {
-    /// <summary>What Edit and Combo share: shortcut keys, TextChanging for typed text, the tip.</summary>
+    /// <summary>What Edit and Combo share: shortcut keys and TextChanging for typed text.</summary>
     internal static class InputKeys
     {
         /// <summary>The text typing ch (or Delete when ch is '\x7F') would leave.</summary>
@@ -52,7 +52,7 @@ namespace GrapeCity.Win.Input
                 case KeyActions.PreviousControl:
                 case KeyActions.MovePreviousControl:
                     bool forward = action == KeyActions.NextControl || action == KeyActions.MoveNextControl;
-                    Control host = (Control)c.FindForm() ?? c.Parent;
+                    Control host = c.FindForm() ?? c.Parent;
                     host?.SelectNextControl(c, forward, true, true, true);
                     keyExit(new KeyExitEventArgs(forward ? ExitKeys.NextControl : ExitKeys.PrevControl));
                     return true;

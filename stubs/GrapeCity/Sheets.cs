@@ -153,7 +153,7 @@ namespace GrapeCity.Win.ElTabelle
                 {
                     moveStatus = MoveStatus.MultiLineEndOfSheet;
                     if (RaiseLeave(CurrentCell.RowIndex, CurrentCell.ColumnIndex, -1, -1, out int tr, out int tc)) { MoveTo(tr, tc); return; }
-                    (FindForm() ?? (Control)Parent)?.SelectNextControl(this, forward, true, true, true);
+                    (FindForm() ?? Parent)?.SelectNextControl(this, forward, true, true, true);
                     return;
                 }
                 target = new[] { r, c };
@@ -164,7 +164,7 @@ namespace GrapeCity.Win.ElTabelle
 
         internal MoveStatus moveStatus;
         int[] target;
-        bool leaving;
+        bool redirecting;
 
         void MoveTo(int r, int c) { if (r >= 0 && r < RowCount && c >= 0 && c < ColumnCount) CurrentCell = Rows[r].Cells[c]; }
 
@@ -265,11 +265,11 @@ namespace GrapeCity.Win.ElTabelle
         /// <summary>A handler that sets NewPosition sends the active cell there once the move is over.</summary>
         protected override void OnCellLeave(DataGridViewCellEventArgs e)
         {
-            if (!leaving)
+            if (!redirecting)
             {
                 int nr = target?[0] ?? -1, nc = target?[1] ?? -1;
                 if (RaiseLeave(e.RowIndex, e.ColumnIndex, nr, nc, out int tr, out int tc))
-                    BeginInvoke((Action)(() => { leaving = true; try { MoveTo(tr, tc); } finally { leaving = false; } }));
+                    BeginInvoke((Action)(() => { redirecting = true; try { MoveTo(tr, tc); } finally { redirecting = false; } }));
             }
             base.OnCellLeave(e);
         }
@@ -316,8 +316,7 @@ namespace GrapeCity.Win.ElTabelle
             if (IsCurrentCellInEditMode && (k == Keys.Enter || (k == Keys.Tab && ProcessTabKey) ||
                 (ExitOnArrows && (k == Keys.Up || k == Keys.Down))))
             {
-                var e = new KeyEventArgs(keyData);
-                OnKeyDown(e);
+                OnKeyDown(new KeyEventArgs(keyData));
                 return true;
             }
             return base.ProcessDialogKey(keyData);

@@ -62,7 +62,7 @@ Public Class MenuTests
 
     ''' <summary>Types the number into the focused box and presses Enter (a digit's keysym is its character code).</summary>
     Private Shared Sub TypeNumber(ByVal digits As String)
-        Press(digits.Select(Function(c) AscW(c)).Concat({&HFF0D}).ToArray())
+        Press(digits.Select(Function(c) AscW(c)).Concat({U.XK_Return}).ToArray())
     End Sub
 
     ''' <summary>Runs body while a timer records each new topmost form (its title) and hands it to act once; a message box is recorded (its text) and closed.</summary>
@@ -123,9 +123,9 @@ Public Class MenuTests
                                         If Not TypeOf f Is frmFwkSubSystemPassword Then Return
                                         For Each a In answers
                                             If f.DialogResult = DialogResult.OK Then Exit For
-                                            If a Is Nothing Then CType(f.CancelButton, Button).PerformClick() : Exit For
+                                            If a Is Nothing Then f.CancelButton.PerformClick() : Exit For
                                             Find(f, "txtPassword").Text = a
-                                            CType(f.AcceptButton, Button).PerformClick()
+                                            f.AcceptButton.PerformClick()
                                         Next
                                     End Sub)
             Assert.Contains("パスワード入力", shown)
@@ -145,7 +145,7 @@ Public Class MenuTests
               mobile As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Jalnorex\Pap05\MobileInfo")
             Dim savedType As Object = sys.GetValue("LocalType"), savedDss As Object = mobile.GetValue("IsGetDss")
             Try
-                sys.SetValue("LocalType", 1)
+                sys.SetValue("LocalType", CInt(FwkConst.LocalType.HonsyaSingle))
                 Using m As New TestMenu("frmTstMenu", ctx)
                     m.Dss.EnabledELtax = False
                     Dim shown = WithDialogs(Sub()

@@ -7,7 +7,7 @@ Imports TechnicalSupport.UI
 Public Class TechnicalSupportTests
     Implements IDisposable
 
-    Private ReadOnly AppData As String = Path.Combine(Path.GetTempPath(), "h9appdata-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly AppData As String = Path.Combine(Path.GetTempPath(), "pap05-appdata-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly PrintOut As String = Path.Combine(AppData, "printed")
 
     Public Sub New()

@@ -52,7 +52,7 @@ Public Class TreeInputTests
         Assert.True(p1.Visible And Not p2.Visible)
         Assert.Equal({"pgeKihon before", "pgeKihon after last=False", "pgeKihon next", "pgeMeisai before", "pgeMeisai after last=True",
                       "pgeMeisai previous", "pgeKihon before", "pgeKihon after last=False"}, Log)
-        UIControlsTests.Press(&HFFC2)
+        UIControlsTests.Press(UIControlsTests.XK_F5)
         Assert.Equal("pgeKihon F5", Log.Last())
         host.Close()
     End Sub

@@ -32,7 +32,7 @@ Public Class UIControlsTests
     <DllImport("libXtst.so.6")> Private Shared Function XTestFakeButtonEvent(ByVal d As IntPtr, ByVal button As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
     End Function
     Friend Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
-    Private Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
+    Friend Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
 
     ''' <summary>A FormBase holding the controls, shown active (ShowActive).</summary>
     Friend Shared Function NewForm(ParamArray controls As Control()) As FormBase

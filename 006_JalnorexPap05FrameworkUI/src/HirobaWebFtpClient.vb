@@ -269,7 +269,7 @@ Public Function Upload(ByVal ftpFileName As String) As Long
 		Try
 			' Major version 6 covers Vista, 7, 8 and 8.1. On those, passive mode is off for
 			' the first built-in try, and on elsewhere.
-			nResult = Upload(ftpFileName, CBool(IIf(IsVista(), False, True)))
+			nResult = Upload(ftpFileName, Not IsVista())
 			Return nResult
 
 		Catch ex As NullReferenceException
@@ -277,7 +277,7 @@ Public Function Upload(ByVal ftpFileName As String) As Long
 				nResult = GetResultCode(FtpResultCode.FtpCancel)
 				Return nResult
 			End If
-			nResult = Upload(ftpFileName, CBool(IIf(IsVista(), True, False)))
+			nResult = Upload(ftpFileName, IsVista())
 		End Try
 	End If
 
@@ -498,14 +498,14 @@ Public Function DownLoad(ByVal dir As String, ByVal ftpFileName As String) As Lo
 
 	If nResult <= 0 Then
 		Try
-			nResult = DownLoad(dir, ftpFileName, CBool(IIf(IsVista(), False, True)))
+			nResult = DownLoad(dir, ftpFileName, Not IsVista())
 			Return nResult
 		Catch ex As NullReferenceException
 			If m_Cancel = True Then
 				nResult = GetResultCode(FtpResultCode.FtpCancel)
 				Return nResult
 			End If
-			nResult = DownLoad(dir, ftpFileName, CBool(IIf(IsVista(), True, False)))
+			nResult = DownLoad(dir, ftpFileName, IsVista())
 		End Try
 	End If
 

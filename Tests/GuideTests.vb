@@ -1,3 +1,4 @@
+Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports Jalnorex.Pap05.Framework.Data
 Imports Jalnorex.Pap05.Framework.UI
@@ -47,12 +48,14 @@ Public Class GuideTests
         target.Focus()
         Dim g = Open(Of JalnorexGuideForm2)()
         Assert.NotNull(g)
+        Dim sheet = CType(Find(g, "dgdGuide"), GrapeCity.Win.ElTabelle.Sheet)
+        sheet.Columns(0).Width += 25
+        Dim wide = sheet.Columns(0).Width
         g.SetBounds(g.Left + 30, g.Top + 20, g.Width + 40, g.Height)
         Dim moved = g.Bounds
         For Each k In "982"
             Press(AscW(k))
         Next
-        Dim sheet = CType(Find(g, "dgdGuide"), GrapeCity.Win.ElTabelle.Sheet)
         Assert.Equal("982", target.Text)
         Assert.Equal(1, sheet.MaxRows)
         Click(g, "btnOK")
@@ -64,8 +67,27 @@ Public Class GuideTests
         Assert.Equal(moved, g.Bounds)
         Click(g, "btnCancel")
         Assert.Equal({"98202 True", "none False"}, closes)
+        ' Restoring the layout must not save the default widths over the saved ones.
+        other.Focus()
+        target.Focus()
+        g = Open(Of JalnorexGuideForm2)()
+        Assert.Equal(wide, CType(Find(g, "dgdGuide"), GrapeCity.Win.ElTabelle.Sheet).Columns(0).Width)
+        Click(g, "btnCancel")
         Assert.Null(Open(Of JalnorexGuideForm2)())
         f.Close()
+    End Sub
+
+    ''' <summary>The designer leaves out a value equal to the declared default, so a new guide must start at it.</summary>
+    <Fact>
+    Public Sub GuidesStartAtTheDefaultsTheDesignerLeavesOut()
+        For Each guide As Object In {New JalnorexGuide2, New JalnorexGuide2ELtax, New JalnorexGuideELtax}
+            For Each p As PropertyDescriptor In TypeDescriptor.GetProperties(guide)
+                Dim declared = TryCast(p.Attributes(GetType(DefaultValueAttribute)), DefaultValueAttribute)
+                If declared IsNot Nothing AndAlso (TypeOf declared.Value Is Boolean OrElse TypeOf declared.Value Is Integer) Then
+                    Assert.True(declared.Value.Equals(p.GetValue(guide)), guide.GetType().Name & "." & p.Name)
+                End If
+            Next
+        Next
     End Sub
 
     <Fact>

@@ -77,14 +77,19 @@ Public Class MigrationTests
     <Fact>
     Public Sub PasswordDialogRefusesWrongAndAcceptsRightPassword()
         SetNMDB("NMDB")
-        WithDialogs(Sub() Main.Main(New String() {}),
-                    Sub(f)
-                        If TypeOf f Is frmMain Then f.Close() : Return
-                        Dim box As TextBox = Ctl(f, "txtPassword")
-                        box.Text = If(box.Text = "", "wrong", "essamshainsenyou")
-                        CType(Ctl(f, "btnOK"), Button).PerformClick()
-                    End Sub)
-        Assert.Equal({"F:パスワード入力", "MB:パスワードが間違っています。", "F:e-PAP環境移行ツール"}, Shown)
+        ' Second round: Update.ini's Password replaces the built-in one.
+        For Each tried In {({"wrong", "essamshainsenyou"}), ({"essamshainsenyou", "kaigi2026"})}
+            If tried(1) = "kaigi2026" Then IO.File.WriteAllText(Ini, "[Executemode]" & vbCrLf & "Password=kaigi2026" & vbCrLf)
+            Shown.Clear()
+            WithDialogs(Sub() Main.Main(New String() {}),
+                        Sub(f)
+                            If TypeOf f Is frmMain Then f.Close() : Return
+                            Dim box As TextBox = Ctl(f, "txtPassword")
+                            box.Text = If(box.Text = "", tried(0), tried(1))
+                            CType(Ctl(f, "btnOK"), Button).PerformClick()
+                        End Sub)
+            Assert.Equal({"F:パスワード入力", "MB:パスワードが間違っています。", "F:e-PAP環境移行ツール"}, Shown)
+        Next
     End Sub
 
     ''' <summary>Shows frmMain with the backup file and export folder filled in, clicks the buttons in turn (running

@@ -32,7 +32,7 @@ Public Class UIControlsTests
     <DllImport("libXtst.so.6")> Private Shared Function XTestFakeButtonEvent(ByVal d As IntPtr, ByVal button As UInteger, ByVal press As Boolean, ByVal delay As IntPtr) As Integer
     End Function
     Friend Shared ReadOnly X As IntPtr = XOpenDisplay(IntPtr.Zero)
-    Friend Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA
+    Friend Const XK_Shift As Integer = &HFFE1, XK_Return As Integer = &HFF0D, XK_F5 As Integer = &HFFC2, XK_KP_Multiply As Integer = &HFFAA, XK_Tab As Integer = &HFF09
 
     ''' <summary>A FormBase holding the controls, shown active (ShowActive).</summary>
     Friend Shared Function NewForm(ParamArray controls As Control()) As FormBase
@@ -137,6 +137,15 @@ Public Class UIControlsTests
         Assert.False(d.ErrorCheck())
         Assert.True(d.cmbMonth.IsError)
         Assert.False(d.cmbYear.IsError Or d.cmbDay.IsError)
+
+        ' Day hidden: month is the last part, so its move forward leaves the editor.
+        d.VisibleDay = False
+        d.cmbMonth.Shortcuts = New GrapeCity.Win.Input.ShortcutCollection({"Tab"}, {GrapeCity.Win.Input.KeyActions.NextControl})
+        Dim exits As New List(Of Object)
+        AddHandler d.KeyExit, Sub(sender, e) exits.Add(sender)
+        d.cmbMonth.Focus()
+        Press(XK_Tab)
+        Assert.Equal({d.cmbMonth}, exits)
         f.Close()
     End Sub
 

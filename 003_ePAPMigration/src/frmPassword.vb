@@ -5,7 +5,7 @@ Public Class frmPassword
     '**************************************************
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' パスワードチェック
-        If txtPassword.Text = "essamshainsenyou" Then
+        If txtPassword.Text = frmMain.GetUpdateIni("Executemode", "Password", "essamshainsenyou") Then
             ' 認証　OK
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             ' Set OK before closing, because Main opens frmMain only when the dialog returns OK.

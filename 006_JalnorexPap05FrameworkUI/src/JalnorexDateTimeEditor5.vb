@@ -762,6 +762,7 @@ cmbDay.Leave _
 
     Private Sub RaiseKeyExit(ByVal sender As Object, ByVal e As KeyExitEventArgs) Handles _
 cmbDay.KeyExit _
+, cmbMonth.KeyExit _
 , cmbYear.KeyExit
 
         Dim prevCtl As JalnorexComboEditor = Nothing

@@ -367,7 +367,7 @@ Partial Public Class JalnorexGuide2
     ''' <summary>
     ''' 入力ガイド表示データセットの、絞込み条件に対応する名称列のインデックスを取得 または設定します。
     ''' </summary>    
-    <Description("入力ガイド表示データセットの、絞込み条件に対応する名称列のインデックスを取得 または設定します。"), Category("Jalnorex"), DefaultValue(-1)>
+    <Description("入力ガイド表示データセットの、絞込み条件に対応する名称列のインデックスを取得 または設定します。"), Category("Jalnorex"), DefaultValue(0)>
     Public Property DataIndexNarrowName() As Integer
         Get
             Return m_DataIndexNarrowName
@@ -380,7 +380,7 @@ Partial Public Class JalnorexGuide2
     ''' <summary>
     ''' 入力ガイド表示データセットの、絞込み条件に対応するコード列のインデックスを取得 または設定します。
     ''' </summary>    
-    <Description("入力ガイド表示データセットの、絞込み条件に対応するコード列のインデックスを取得 または設定します。"), Category("Jalnorex"), DefaultValue(-1)>
+    <Description("入力ガイド表示データセットの、絞込み条件に対応するコード列のインデックスを取得 または設定します。"), Category("Jalnorex"), DefaultValue(0)>
     Public Property DataIndexNarrowCode() As Integer
         Get
             Return m_DataIndexNarrowCode
@@ -513,7 +513,7 @@ Partial Public Class JalnorexGuide2
     ''' </summary>    
     <Description("入力ガイドのガイド登録機能を使用するかを取得 または設定します。")>
     <Category("Jalnorex")>
-    <DefaultValue(True)>
+    <DefaultValue(False)>
     Public Property IsAddGuide() As Boolean
         Get
             Return m_AddGuide
@@ -631,7 +631,7 @@ Partial Public Class JalnorexGuide2
     <Category("Jalnorex")>
     <Description("ターゲットテキスト変更時、ガイドの位置決めを行なうかどうかを取得 または設定します。")>
     <Browsable(False)>
-    <DefaultValue(True)>
+    <DefaultValue(False)>
     Public Property isChangeSelectGuide() As Boolean
         Set(ByVal Value As Boolean)
             m_isChangeSelectGuide = Value
@@ -645,7 +645,7 @@ Partial Public Class JalnorexGuide2
     ''' ガイドのヘッダークリック時、並び替えを行なう場合はTrue、行なわない場合はFalse
     ''' </summary>    
     <Description("ガイドのヘッダークリック時、並び替えを行なう場合はTrue、行なわない場合はFalse")>
-    <DefaultValue(True)>
+    <DefaultValue(False)>
     <Category("Jalnorex")>
     Public Property isHeaderSort() As Boolean
         Set(ByVal Value As Boolean)
@@ -660,7 +660,7 @@ Partial Public Class JalnorexGuide2
     ''' 前方一致の場合はTrue、完全一致の場合はFalse
     ''' </summary>    
     <Description("前方一致の場合はTrue、完全一致の場合はFalse")>
-    <DefaultValue(True)>
+    <DefaultValue(False)>
     <Category("Jalnorex")>
     Public Property isPrefixSearch() As Boolean
         Set(ByVal Value As Boolean)
@@ -990,6 +990,8 @@ Partial Public Class JalnorexGuide2
                 End If
             Next
         Next
+        ' Setting the bounds above saved the record while the columns still had their default widths.
+        SaveGuideInfo()
 
         ' Keeps the restored window inside the working area of the monitor nearest to it.
         ScreenArea = MonitorController.GetNearestMonitor(m_GuideForm).WorkingArea

@@ -588,7 +588,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
     <System.ComponentModel.Description("入力ガイド表示データセットの、絞込み条件に対応する名称列のインデックスを取得 または設定します。")> _
-  <System.ComponentModel.DefaultValue(-1)> _
+  <System.ComponentModel.DefaultValue(0)> _
     Public Property DataIndexNarrowName() As Integer
         Get
             Return m_DataIndexNarrowName
@@ -605,7 +605,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <returns></returns>
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
-    <System.ComponentModel.DefaultValue(-1)> _
+    <System.ComponentModel.DefaultValue(0)> _
     <System.ComponentModel.Description("入力ガイド表示データセットの、絞込み条件に対応するコード列のインデックスを取得 または設定します。")> _
     Public Property DataIndexNarrowCode() As Integer
         Get
@@ -785,7 +785,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
     <System.ComponentModel.Description("入力ガイドのガイド登録機能を使用するかを取得 または設定します。")> _
-    <System.ComponentModel.DefaultValue(True)> _
+    <System.ComponentModel.DefaultValue(False)> _
     Public Property IsAddGuide() As Boolean
         Get
             Return m_AddGuide
@@ -925,7 +925,7 @@ Partial Public Class JalnorexGuide2ELtax
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.Category("Jalnorex")> _
     <System.ComponentModel.Description("ターゲットテキスト変更時、ガイドの位置決めを行なうかどうかを取得 または設定します。")> _
-    <System.ComponentModel.DefaultValue(True)> _
+    <System.ComponentModel.DefaultValue(False)> _
     Public Property isChangeSelectGuide() As Boolean
         Get
             Return Me.m_isChangeSelectGuide
@@ -943,7 +943,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
     <System.ComponentModel.Description("ガイドのヘッダークリック時、並び替えを行なう場合はTrue、行なわない場合はFalse")> _
-    <System.ComponentModel.DefaultValue(True)> _
+    <System.ComponentModel.DefaultValue(False)> _
     Public Property isHeaderSort() As Boolean
         Get
             Return Me.m_isHeaderSort
@@ -961,7 +961,7 @@ Partial Public Class JalnorexGuide2ELtax
     ''' <remarks></remarks>
     <System.ComponentModel.Category("Jalnorex")> _
     <System.ComponentModel.Description("前方一致の場合はTrue、完全一致の場合はFalse")> _
-    <System.ComponentModel.DefaultValue(True)> _
+    <System.ComponentModel.DefaultValue(False)> _
     Public Property isPrefixSearch() As Boolean
         Get
             Return Me.m_isPrefixSearch
@@ -1518,6 +1518,8 @@ Partial Public Class JalnorexGuide2ELtax
                 End If
             Next
         Next
+        ' Setting the bounds above saved the record while the columns still had their default widths.
+        SaveGuideInfo()
 
         ' Keeps the popup inside the working area of the nearest monitor.
         Dim b As Rectangle = MonitorController.GetNearestMonitor(Me.m_GuideForm).WorkingArea

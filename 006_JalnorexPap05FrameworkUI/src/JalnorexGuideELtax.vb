@@ -560,7 +560,7 @@ Public Class JalnorexGuideELtax
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <DefaultValue(True), _
+    <DefaultValue(False), _
     Description("入力ガイドのガイド登録機能を使用するかを取得 または設定します。"), _
     Category("Jalnorex")> _
      Public Property IsAddGuide() As Boolean
@@ -607,7 +607,7 @@ Public Class JalnorexGuideELtax
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <DefaultValue(50), _
+    <DefaultValue(0), _
     Description("入力ガイドのコード欄の列の幅を取得 または設定します。"), _
     Category("Jalnorex")> _
      Public Property GridCodeWidth() As Integer
@@ -631,7 +631,7 @@ Public Class JalnorexGuideELtax
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <DefaultValue(135), _
+    <DefaultValue(0), _
     Description("入力ガイドの名称欄の列の幅を取得 または設定します。"), _
     Category("Jalnorex")> _
      Public Property GridNameWidth() As Integer
